@@ -1,0 +1,4 @@
+Partial Public Class frmLyrical
+	Inherits System.Windows.Forms.Form
+
+End Class
