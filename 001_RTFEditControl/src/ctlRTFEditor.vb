@@ -319,7 +319,7 @@ Public Class ctlRTFEditor
         ' Default 1 keeps the image size; the result multiplies both sides, so 0.5 turns a 200 by
         ' 100 image into 100 by 50.
         Dim tMult As Single = PopupSlider("Set Image Scale", _
-            Slider.ctlSlider.SlideDirectionType.Horizonal, 2, -1, , , 1, 1)
+            Slider.ctlSlider.SlideDirectionType.Horizontal, 2, -1, , , 1, 1)
 
         ' Cutting moves the selected object onto the clipboard, where it is read back as a bitmap
         ' and the scaled copy pasted in its place.
@@ -342,7 +342,7 @@ Public Class ctlRTFEditor
     ''' slider returns the product of both axes.
     ''' </summary>
     Function PopupSlider(ByVal Title As String, _
-      Optional ByVal SlideDirection As Slider.ctlSlider.SlideDirectionType = Slider.ctlSlider.SlideDirectionType.Horizonal, _
+      Optional ByVal SlideDirection As Slider.ctlSlider.SlideDirectionType = Slider.ctlSlider.SlideDirectionType.Horizontal, _
       Optional ByVal SlideHScale As Single = 1, _
       Optional ByVal SlideVScale As Single = 1, _
       Optional ByVal SlideHOffset As Single = 0, _
@@ -371,11 +371,11 @@ Public Class ctlRTFEditor
         frmSlide.Controls.Add(tSlider)
 
         Select Case SlideDirection
-            Case ctlSlider.SlideDirectionType.Circular
+            Case ctlSlider.SlideDirectionType.Any
                 frmSlide.Width = 200
                 frmSlide.Height = 200
 
-            Case ctlSlider.SlideDirectionType.Horizonal
+            Case ctlSlider.SlideDirectionType.Horizontal
                 frmSlide.Width = 200
                 frmSlide.Height = 50
                 tSlider.SlideHValue(True) = DefaultValue
@@ -399,10 +399,10 @@ Public Class ctlRTFEditor
         frmSlide.ShowDialog()
 
         Select Case SlideDirection
-            Case ctlSlider.SlideDirectionType.Circular
+            Case ctlSlider.SlideDirectionType.Any
                 PopupSlider = tSlider.SlideHValue(True) * tSlider.SlideVValue(True)
 
-            Case ctlSlider.SlideDirectionType.Horizonal
+            Case ctlSlider.SlideDirectionType.Horizontal
                 PopupSlider = tSlider.SlideHValue(True)
 
             Case ctlSlider.SlideDirectionType.Vertical

@@ -339,6 +339,22 @@ Partial Public Class ctlSlider
         AdjustPosition()
     End Sub
 
+    ''' <summary>
+    ''' With ShowValue on, the handle's label shows the value in VFormat; the two-way slider shows
+    ''' the product of its values, as PopupSlider returns it.
+    ''' </summary>
+    Private Sub UpdateValue()
+        If Not _ShowValue Then Exit Sub
+        Select Case _SDir
+            Case SlideDirectionType.Horizontal
+                Me.lblText.Text = SlideHValue.ToString(VFormat)
+            Case SlideDirectionType.Vertical
+                Me.lblText.Text = SlideVValue.ToString(VFormat)
+            Case SlideDirectionType.Any
+                Me.lblText.Text = (SlideHValue * SlideVValue).ToString(VFormat)
+        End Select
+    End Sub
+
     Private Sub ctlSlider_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
     End Sub

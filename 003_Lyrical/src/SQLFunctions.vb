@@ -131,6 +131,22 @@ Public Module SQLFunctions
 
 
     End Sub
+    ''' <summary>
+    ''' The same for an SQLite file through Mono.Data.Sqlite, which stands in for Jet where Mono runs
+    ''' the program. A missing file fails as it does under Jet instead of being created empty; SQLite
+    ''' has no users, so User and Pwd are not used.
+    ''' </summary>
+    Public Sub InitCon(ByRef con As Mono.Data.Sqlite.SqliteConnection, ByVal FileName As String, ByVal User As String, ByVal Pwd As String, Optional ByVal Timeout As Integer = 15)
+        Try
+            con = New Mono.Data.Sqlite.SqliteConnection("Data Source=" & FileName & ";FailIfMissing=True;Default Timeout=" & Timeout)
+            con.Open()
+        Catch ex As Exception
+            Try
+                con.Dispose()
+            Catch
+            End Try
+        End Try
+    End Sub
     Private SqlAnxForm As Form
     Public Sub InitSQLAnx()
         Dim LO As Label

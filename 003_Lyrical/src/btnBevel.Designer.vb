@@ -20,9 +20,22 @@ Partial Class btnBevel
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
+        _Enabled = MyBase.Enabled
+        _Text = MyBase.Text
+        _Font = MyBase.Font
+        _Backcolor = MyBase.BackColor
+        AddHandler MyBase.SizeChanged, AddressOf Me.SizeChanged
+        AddHandler MyBase.EnabledChanged, AddressOf Me.EnabledChanged
+        AddHandler MyBase.LocationChanged, AddressOf Me.LocationChanged
+        isInit = True
     End Sub
 
 End Class

@@ -358,7 +358,7 @@ Public Class frmBackGenerator
     End Sub
     Public Function OpenBackground(ByVal FName As String)
         Dim V As clsVarList = GetSettingFile(FName, "|")
-        IMG = New Bitmap("Backgrounds\" & V("IMAGE", ""))
+        IMG = New Bitmap(IO.Path.Combine("Backgrounds", CStr(V("IMAGE", ""))))
         ' Position and size come straight from the file, without the range checks used while
         ' dragging.
         pnlSample.Left = pnlImage.Width * CType(V("LEFT", ""), Single)

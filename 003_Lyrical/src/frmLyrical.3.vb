@@ -732,7 +732,7 @@ Inherits System.Windows.Forms.Form
         Me.sldPauseLength.SlideAnchor = System.Windows.Forms.AnchorStyles.None
         Me.sldPauseLength.SlideBorder = System.Windows.Forms.BorderStyle.FixedSingle
         Me.sldPauseLength.SlideColor = System.Drawing.Color.DarkKhaki
-        Me.sldPauseLength.SlideDirection = Slider.ctlSlider.SlideDirectionType.stRIGHT
+        Me.sldPauseLength.SlideDirection = Slider.ctlSlider.SlideDirectionType.Horizontal
         Me.sldPauseLength.SlideFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.sldPauseLength.SlideForeColor = System.Drawing.SystemColors.ControlText
         Me.sldPauseLength.SlideHeight = 16
@@ -1153,7 +1153,7 @@ Inherits System.Windows.Forms.Form
         Me.sldA.SlideAnchor = System.Windows.Forms.AnchorStyles.None
         Me.sldA.SlideBorder = System.Windows.Forms.BorderStyle.FixedSingle
         Me.sldA.SlideColor = System.Drawing.Color.DarkGray
-        Me.sldA.SlideDirection = Slider.ctlSlider.SlideDirectionType.stUP
+        Me.sldA.SlideDirection = Slider.ctlSlider.SlideDirectionType.Vertical
         Me.sldA.SlideFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.sldA.SlideForeColor = System.Drawing.SystemColors.ControlText
         Me.sldA.SlideHeight = 26

@@ -276,7 +276,7 @@ Partial Public Class frmLyrical
         lvResults.Items.Clear()
         rs.Open(SearchSQL)
         While Not rs.EOF
-            Dim item As New ListViewItem(rs!Title)
+            Dim item As New ListViewItem(CStr(rs!Title))
             item.Tag = rs!ID
             item.SubItems.Add(rs!Artist)
             item.SubItems.Add(rs!Album)

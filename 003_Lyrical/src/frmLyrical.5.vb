@@ -342,7 +342,7 @@ Partial Public Class frmLyrical
         ' AddSong.
         Dim VL As clsVarList = GetSettingFile(FName, Chr(18))
         For i = 0 To VL.Count - 1
-            AddSong(VL.Item(i, ""))
+            AddSong(VL.Value(i, ""))
         Next
     End Sub
     Public Sub SavePlaylist(ByVal FName As String)
@@ -705,7 +705,7 @@ Partial Public Class frmLyrical
         GetCursorPos(CurPosition)
         ' The current value is passed negated and the result is made absolute, so ScrollPause
         ' stays a non-negative number of milliseconds.
-        ScrollPause = Math.Abs(PopupSlider("Scroll Speed", Slider.ctlSlider.SlideDirectionType.sdtUp Or Slider.ctlSlider.SlideDirectionType.sdtDown, 100, 1, -100, 0, 1, -ScrollPause, CurPosition.X, _
+        ScrollPause = Math.Abs(PopupSlider("Scroll Speed", Slider.ctlSlider.SlideDirectionType.Horizontal, 100, 1, -100, 0, 1, -ScrollPause, CurPosition.X, _
           CurPosition.Y))
         SaveSettingValue("TIMELINE", "SPEED", ScrollPause, Chr(18))
     End Sub
@@ -733,7 +733,7 @@ Partial Public Class frmLyrical
         Dim CurPosition As Point
         GetCursorPos(CurPosition)
         ' The slider works in FadeRate × 500, so 0.01 shows as 5.
-        FadeRate = PopupSlider("Fade Rate", Slider.ctlSlider.SlideDirectionType.sdtUp Or Slider.ctlSlider.SlideDirectionType.sdtDown, 9, 1, 1, 0, 0, FadeRate * 500, CurPosition.X, _
+        FadeRate = PopupSlider("Fade Rate", Slider.ctlSlider.SlideDirectionType.Horizontal, 9, 1, 1, 0, 0, FadeRate * 500, CurPosition.X, _
          CurPosition.Y) / 500
         SaveSettingValue("TIMELINE", "FADERATE", FadeRate, Chr(18))
 

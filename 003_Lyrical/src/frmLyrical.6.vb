@@ -267,6 +267,8 @@ Partial Public Class frmLyrical
         ' Reloads the list so a background made in the generator appears.
         LoadBackgroundIcons()
     End Sub
+    ' The delimiter of the RECORDING settings file, the same as the other settings files'.
+    Private Const AppKey As String = Chr(18)
     Public Sub LoadRecording()
         cboSampleRate.SelectedIndex = GetSettingValue("RECORDING", "SAMPLE", 0, AppKey)
         cboBits.SelectedIndex = GetSettingValue("RECORDING", "BIT", 0, AppKey)

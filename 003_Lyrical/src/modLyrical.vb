@@ -16,7 +16,7 @@ Module modLyrical
     Public IsReg As Boolean
     Public GuidVal As String
     Public DBName As String = "Lyrical.LYR"
-    Public MyCon As OleDb.OleDbConnection
+    Public MyCon As Mono.Data.Sqlite.SqliteConnection
 
     Public CurCharPos As Integer
     Public CurStopIndex As Integer
@@ -41,7 +41,7 @@ Module modLyrical
         SaveSettingFile(FName, clsSettings, DELIMETER)
     End Sub
 
-    Public Function GetSettingValue(ByVal Section As String, ByVal Key As String, ByVal DefaultValue As String, Optional ByVal DELIMETER As String = Chr(18)) As String
+    Public Function GetSettingValue(ByVal Section As String, ByVal Key As String, Optional ByVal DefaultValue As String = "", Optional ByVal DELIMETER As String = Chr(18)) As String
         Dim FName As String = Section + ".ini"
         Dim RetVal As String
         Dim clsSettings As clsVarList = GetSettingFile(FName, DELIMETER)
