@@ -214,7 +214,7 @@ Partial Public Class frmLyrical
         pnlSearch.Height = 304
     End Sub
 
-    Private Sub btnSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSearch.Click
         DoSearch()
     End Sub
 
@@ -291,7 +291,7 @@ Partial Public Class frmLyrical
 
     End Sub
 
-    Private Sub lblTitle_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lblTitle_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblTitle.DoubleClick
         If pnlSearch.Height > 28 Then
             pnlSearch.Height = 28
         Else
@@ -312,18 +312,18 @@ Partial Public Class frmLyrical
         Me.Height = rScreen.Height
     End Sub
 
-    Private Sub mnuOpenProjection_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuOpenProjection_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpenProjection.Click
         Dim frm As New frmPreview
         frm.Show()
         frm.SetProjection()
     End Sub
 
-    Private Sub mnuAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAdd.Click
         If lvResults.SelectedItems.Count = 0 Then Exit Sub
         AddSong(lvResults.SelectedItems(0).Tag)
     End Sub
 
-    Private Sub mnuPreview_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuPreview_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPreview.Click
         If lvResults.SelectedItems.Count = 0 Then Exit Sub
         Dim rf As New Form
         Dim rt As RichTextBox
@@ -357,16 +357,16 @@ Partial Public Class frmLyrical
 
     End Sub
 
-    Private Sub mnuResetPos_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuResetPos_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuResetPos.Click
         ResetPos()
     End Sub
 
-    Private Sub mnuReg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuReg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuReg.Click
         Dim frmReg As New frmReg
         frmReg.ShowDialog()
     End Sub
 
-    Private Sub mnuBGDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuBGDelete.Click
+    Private Sub mnuBGDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDelete.Click
         If lvResults.SelectedItems.Count = 0 Then Exit Sub
         If XBOX("are you sure you want to delete the selected song from the database?", MsgBoxStyle.YesNo, "Delete A Song") = DialogResult.No Then Exit Sub
         Dim rs As New clsSQLRecordset(MyCon)
@@ -375,7 +375,7 @@ Partial Public Class frmLyrical
         lvResults.SelectedItems(0).Remove()
     End Sub
 
-    Private Sub mnuImport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuImport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuImport.Click
         Dim fd As New OpenFileDialog()
 
         fd.InitialDirectory = "c:\"
@@ -388,7 +388,7 @@ Partial Public Class frmLyrical
         End If
     End Sub
 
-    Private Sub mnuExport_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuExport_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuExport.Click
         If SearchSQL = "" Then Exit Sub
         If XBOX("This will export all items in the 'Search Results' window.", MsgBoxStyle.OkCancel, "Export") = DialogResult.Cancel Then Exit Sub
         If lvResults.Items.Count = 0 Then
@@ -413,7 +413,7 @@ Partial Public Class frmLyrical
         ExportData(SearchSQL, strFile)
     End Sub
 
-    Private Sub mnuCCLI_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuCCLI_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCCLI.Click
         Dim frm As New frmCCLI
         frm.ShowDialog()
     End Sub
@@ -464,12 +464,12 @@ rtfText.Click, pnlPView.Click, pnlBack.Click, rtfPreview.Click, lvBackgrounds.Cl
 
     End Sub
 
-    Private Sub pnlFields_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub pnlFields_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnlFields.Resize
         If pnlFields.Height > 216 Then pnlFields.Height = 216
         SaveSettingValue("PLAYLIST", "FIELDS", pnlFields.Height)
     End Sub
 
-    Private Sub pnlFields_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub pnlFields_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnlFields.DoubleClick
         If pnlFields.Height < 216 Then
             pnlFields.Height = 216
         Else
@@ -477,7 +477,7 @@ rtfText.Click, pnlPView.Click, pnlBack.Click, rtfPreview.Click, lvBackgrounds.Cl
         End If
     End Sub
 
-    Private Sub pnlChain_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub pnlChain_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnlChain.Click
         If Linked Then
             Linked = False
             pnlChain.BackgroundImage = img_UnLinked
@@ -487,13 +487,13 @@ rtfText.Click, pnlPView.Click, pnlBack.Click, rtfPreview.Click, lvBackgrounds.Cl
         End If
     End Sub
 
-    Private Sub rtfEditor_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub rtfEditor_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles rtfEditor.Load
         rtfEditor.RTFObject.Font = New Font("Arial", 12)
         rtfEditor.RTFObject.BackColor = Color.Black
         rtfEditor.RTFObject.ForeColor = Color.White
     End Sub
 
-    Private Sub lvPlaylist_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lvPlaylist_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvPlaylist.SelectedIndexChanged
         If lvPlaylist.SelectedItems.Count = 0 Then Exit Sub
 
         selSong = lvPlaylist.SelectedItems(0).Tag

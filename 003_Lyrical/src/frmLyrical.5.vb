@@ -70,7 +70,7 @@ Partial Public Class frmLyrical
     End Sub
 
 
-    Private Sub lvPlaylist_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub lvPlaylist_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles lvPlaylist.DragEnter
 
         If e.Data.GetDataPresent("System.Windows.Forms.ListViewItem", True) Then
             e.Effect = DragDropEffects.Move
@@ -84,7 +84,7 @@ Partial Public Class frmLyrical
     ''' Only drops carrying a ListViewItem are accepted. Its Tag is passed to AddSong as the song
     ''' ID.
     ''' </summary>
-    Private Sub lvPlaylist_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub lvPlaylist_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles lvPlaylist.DragDrop
 
         If e.Data.GetDataPresent("System.Windows.Forms.ListViewItem", True) = False Then Exit Sub
 
@@ -143,7 +143,7 @@ Partial Public Class frmLyrical
         End Try
     End Sub
 
-    Private Sub btnShow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnShow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShow.Click
         If lvPlaylist.SelectedItems.Count = 0 Then Exit Sub
 
         DisplaySelection()
@@ -221,7 +221,7 @@ Partial Public Class frmLyrical
         End If
 
     End Sub
-    Private Sub chkAutoScroll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkAutoScroll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkAutoScroll.CheckedChanged
         If chkAutoScroll.Checked Then
             pnlPauseLength.Enabled = True
             lblPauseLength.Enabled = True
@@ -231,7 +231,7 @@ Partial Public Class frmLyrical
         End If
 
     End Sub
-    Private Sub btnApply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnApply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnApply.Click
         If lvPlaylist.SelectedItems.Count = 0 Then Exit Sub
 
 
@@ -246,7 +246,7 @@ Partial Public Class frmLyrical
         End If
 
     End Sub
-    Private Sub btnAddTitle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnAddTitle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddTitle.Click
         If lvPlaylist.SelectedItems.Count = 0 Then Exit Sub
 
         If txtTitle.Text = "" Then Exit Sub
@@ -263,7 +263,7 @@ Partial Public Class frmLyrical
         rtfEditor.RTFObject.SelectionAlignment = HorizontalAlignment.Center
 
     End Sub
-    Private Sub mnuMoveUp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuMoveUp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMoveUp.Click
 
         If lvPlaylist.SelectedItems.Count = 0 Then Exit Sub
         Dim i As Integer = lvPlaylist.SelectedItems(0).Index
@@ -278,7 +278,7 @@ Partial Public Class frmLyrical
         lvPlaylist.SelectedItems(0).Remove()
 
     End Sub
-    Private Sub mnuMoveDown_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuMoveDown_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMoveDown.Click
         If lvPlaylist.SelectedItems.Count = 0 Then Exit Sub
         Dim i As Integer = lvPlaylist.SelectedItems(0).Index
         If i = lvPlaylist.Items.Count - 1 Then Exit Sub
@@ -291,7 +291,7 @@ Partial Public Class frmLyrical
         lvPlaylist.Items.Insert(i + 2, LS)
         lvPlaylist.SelectedItems(0).Remove()
     End Sub
-    Private Sub mnuRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRemove.Click
         If lvPlaylist.SelectedItems.Count = 0 Then Exit Sub
 
         If curSong.ID = selSong.ID Then
@@ -301,7 +301,7 @@ Partial Public Class frmLyrical
         selSong.Reset()
         ShowSelection()
     End Sub
-    Private Sub mnuCreate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuCreate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCreate.Click
         Dim S As New clsSong
 
         S.Title = "NEW ENTRY - " & Now.Date()
@@ -323,7 +323,7 @@ Partial Public Class frmLyrical
         AddSong(S.ID)
 
     End Sub
-    Private Sub mnuSaveCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuSaveCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSaveCopy.Click
         If lvPlaylist.SelectedItems.Count = 0 Then Exit Sub
         Dim S As clsSong = lvPlaylist.SelectedItems(0).Tag
 
@@ -356,11 +356,11 @@ Partial Public Class frmLyrical
         SaveSettingFile(FName, VL, Chr(18))
 
     End Sub
-    Private Sub pnlLists_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub pnlLists_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pnlLists.MouseDown
         mnuLists.Show(CType(sender, Control), New Point(e.X, e.Y))
 
     End Sub
-    Private Sub mnuSavePlaylist_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuSavePlaylist_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSavePlaylist.Click
         Dim SD As New SaveFileDialog
 
         SD.Title = "Save Lyrical Playlist"
@@ -373,7 +373,7 @@ Partial Public Class frmLyrical
         SavePlaylist(SD.FileName)
 
     End Sub
-    Private Sub mnuLoadPlaylist_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuLoadPlaylist_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuLoadPlaylist.Click
         Dim SD As New OpenFileDialog
 
         SD.Title = "Load Lyrical Playlist"
@@ -520,7 +520,7 @@ Partial Public Class frmLyrical
         End With
 
     End Sub
-    Private Sub sldA_SlideEvent(ByVal oltdX As Integer, ByVal oltdY As Integer, ByVal newX As Integer, ByVal newY As Integer)
+    Private Sub sldA_SlideEvent(ByVal oltdX As Integer, ByVal oltdY As Integer, ByVal newX As Integer, ByVal newY As Integer) Handles sldA.SlideEvent
         SetPosition()
     End Sub
     Public Sub SetPosition()
@@ -631,7 +631,7 @@ Partial Public Class frmLyrical
             Application.DoEvents()
         Loop
     End Sub
-    Private Sub btnDown_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnDown_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDown.Click
         ScrollDown()
     End Sub
     Public Sub ScrollDown()
@@ -691,7 +691,7 @@ Partial Public Class frmLyrical
     Private Sub sldA_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
 
     End Sub
-    Private Sub sldA_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub sldA_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles sldA.MouseMove
         sltdX = e.X
         sltdY = e.Y
     End Sub

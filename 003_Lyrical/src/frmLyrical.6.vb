@@ -232,7 +232,7 @@ Partial Public Class frmLyrical
     End Sub
 
 
-    Private Sub mnuDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuBGDelete.Click
         If lvBackgrounds.SelectedItems.Count = 0 Then Exit Sub
 
         Dim CurItem As ListViewItem

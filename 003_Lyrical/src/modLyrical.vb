@@ -241,12 +241,8 @@ Module modLyrical
         Dim RV As String
         Dim I As Integer
         Try
-            L = FileLen(FName)
-            I = FreeFile()
-            FileOpen(I, FName, OpenMode.Binary)
-            RV = Space(CInt(L))
-            FileGet(I, RV)
-            FileClose(I)
+            ' Read with the encoding that Print writes, so characters past 127 come back as written.
+            RV = IO.File.ReadAllText(FName, System.Text.Encoding.Default)
         Catch ex As Exception
             Return ""
         End Try
