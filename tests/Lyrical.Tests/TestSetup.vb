@@ -53,3 +53,39 @@ Public Class DialogAnswerer
         Tick.Dispose()
     End Sub
 End Class
+
+''' <summary>
+''' The main window, started once as a user starts it (a first start, on a database of its own),
+''' with every dialog of the start answered OK.
+''' </summary>
+Public Module MainWindow
+    Private Main As frmLyrical
+    Public StartDialogs As List(Of String)
+
+    Public Function Open() As frmLyrical
+        If Main IsNot Nothing Then Return Main
+        IO.File.Delete("LYRICAL.ini")
+        IO.File.Delete("CURLIST.ini")
+        SaveSettingValue("DB", "NAME", NewSongDatabase())
+        Using Answer As New DialogAnswerer(DialogResult.OK)
+            Main = New frmLyrical
+            Main.Show()
+            Application.DoEvents()
+            StartDialogs = Answer.Seen
+        End Using
+        Return Main
+    End Function
+
+    ''' <summary>
+    ''' Adds a song to the database and returns its ID.
+    ''' </summary>
+    Public Function NewSong(ByVal Title As String, Optional ByVal Lyrics As String = "") As Integer
+        Dim S As New clsSong
+        S.Title = Title
+        S.Artist = "Artist of " & Title
+        S.Album = "Album"
+        S.Lyrics = Lyrics
+        S.Save()
+        Return S.ID
+    End Function
+End Module

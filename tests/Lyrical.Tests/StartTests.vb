@@ -1,0 +1,41 @@
+Public Class StartTests
+    <Fact>
+    Public Sub TrialDatesAreWrittenAndReadBack()
+        Dim FName As String = IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString & ".sys")
+        Dim Installed As Date = New Date(2026, 1, 31)
+        Dim Used As Date = New Date(2026, 12, 9)
+        Dim I As Integer = FreeFile()
+        FileOpen(I, FName, OpenMode.Output)
+        Print(I, "GUID" & Chr(18) & DateEncrypt(Installed) & Chr(18) & DateEncrypt(Used))
+        FileClose(I)
+        Dim Vals() As String = GetFileAsString(FName).Split(Chr(18))
+        Console.WriteLine(String.Join(",", Vals.Select(Function(V) String.Join(" ", V.Select(Function(C) AscW(C).ToString)))))
+        Assert.Equal("GUID", Vals(0))
+        Assert.Equal(Installed, DateDecrypt(Vals(1)))
+        Assert.Equal(Used, DateDecrypt(Vals(2)))
+    End Sub
+End Class
+
+Public Class MainWindowStartTests
+    <Fact>
+    Public Sub FirstStartShowsTheEulaAndTheTrial()
+        Dim F As frmLyrical = MainWindow.Open()
+        Assert.Contains(StartDialogs, Function(S) S.StartsWith("End User License Agreement"))
+        Assert.Equal("TRUE", GetSettingValue("LYRICAL", "EULA"))
+        Assert.Contains(StartDialogs, Function(S) S.StartsWith("NOT REGISTERED: You have 30 days left"))
+        Assert.Equal("LYRICAL    ver: 2006.08.01A", F.Text)
+        Assert.StartsWith("SEARCH", F.lblTitle.Text)
+    End Sub
+
+    <Fact>
+    Public Sub WindowPositionsAreSavedAndLoaded()
+        Dim F As frmLyrical = MainWindow.Open()
+        Dim Width As Integer = F.pnlPlaylist.Width
+        F.pnlPlaylist.Width = Width + 40
+        SaveObjPos(F.pnlPlaylist)
+        F.pnlPlaylist.Width = Width
+        LoadObjPos(F.pnlPlaylist)
+        Assert.Equal(Width + 40, F.pnlPlaylist.Width)
+        Assert.Equal(CStr(Width + 40), GetSettingValue("pnlPlaylist", "WIDTH"))
+    End Sub
+End Class
