@@ -339,7 +339,7 @@ Public Class frmBackGenerator
         Try
             ' Blends a copy so IMG stays unfaded for later previews.
             IMGi = BlendEdges(CType(IMG.Clone(), Bitmap), RC, pnlSample.BackColor)
-            IMGi.Save("Backgrounds\" & txtName.Text & ".jpg", Drawing.Imaging.ImageFormat.Jpeg)
+            IMGi.Save(IO.Path.Combine("Backgrounds", txtName.Text & ".jpg"), Drawing.Imaging.ImageFormat.Jpeg)
         Catch ex As Exception
 
         End Try

@@ -340,7 +340,7 @@ Partial Public Class frmLyrical
         rt.Clear()
 
         Try
-            rt.Rtf = s.Lyrics
+            If s.Lyrics.StartsWith("{\rtf") Then rt.Rtf = s.Lyrics
         Catch ex As Exception
         End Try
 

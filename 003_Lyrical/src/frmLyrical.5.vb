@@ -36,11 +36,11 @@ Partial Public Class frmLyrical
         End If
 
 
-        ' Lyrics that are not valid RTF make the Rtf assignment fail. The error is skipped and the
-        ' editor stays empty, because it was cleared above.
+        ' Lyrics that are not RTF are not assigned as RTF, so the editor stays empty, because it
+        ' was cleared above.
         If selSong.Lyrics <> "" Then
 
-            rtfEditor.RTFObject.Rtf = selSong.Lyrics
+            If selSong.Lyrics.StartsWith("{\rtf") Then rtfEditor.RTFObject.Rtf = selSong.Lyrics
             ' Empty text here means the stored lyrics were plain text. They are rebuilt as white
             ' Arial 12 on black, then saved back as RTF, so this happens only once per song.
             If rtfEditor.RTFObject.Text = "" Then
@@ -272,10 +272,10 @@ Partial Public Class frmLyrical
         Dim LS As ListViewItem
         LS = lvPlaylist.SelectedItems(0).Clone
 
-        ' The clone is inserted before the original is removed. Removing the still-selected
-        ' original leaves the clone in its place.
+        ' The clone is inserted before the original is removed. Removing the original, now one
+        ' further down, leaves the clone in its place.
         lvPlaylist.Items.Insert(i - 1, LS)
-        lvPlaylist.SelectedItems(0).Remove()
+        lvPlaylist.Items(i + 1).Remove()
 
     End Sub
     Private Sub mnuMoveDown_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMoveDown.Click
@@ -289,7 +289,7 @@ Partial Public Class frmLyrical
         ' The offset is i + 2 because the original still occupies index i. For A,B,C moving A
         ' down, this gives A,B,A',C and then B,A',C.
         lvPlaylist.Items.Insert(i + 2, LS)
-        lvPlaylist.SelectedItems(0).Remove()
+        lvPlaylist.Items(i).Remove()
     End Sub
     Private Sub mnuRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRemove.Click
         If lvPlaylist.SelectedItems.Count = 0 Then Exit Sub

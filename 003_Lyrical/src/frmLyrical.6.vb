@@ -203,7 +203,7 @@ Partial Public Class frmLyrical
 
             ANX.Text = "Loading: " & T
 
-            IMG = New Bitmap("Backgrounds\" & T & ".jpg")
+            IMG = New Bitmap(IO.Path.Combine("Backgrounds", T & ".jpg"))
 
             Curimg = New Bitmap(64, 64)
 

@@ -1,0 +1,189 @@
+''' <summary>
+''' The main window's jobs, each driven through frmLyrical's own code on songs of the test's own.
+''' </summary>
+Public Class MainWindowTests
+    Private ReadOnly F As frmLyrical = MainWindow.Open()
+    Private Const ThreeVerses As String = "First verse line" & vbCrLf & "still first" & vbCrLf & vbCrLf & "Second verse" & vbCrLf & vbCrLf & "Third verse" & vbCrLf
+
+    Public Sub New()
+        Dim RS As New clsSQLRecordset(MyCon)
+        RS.Execute("Delete From Songs")
+        F.lvPlaylist.Items.Clear()
+        F.lvResults.Items.Clear()
+        curSong.Reset()
+        For Each T As TextBox In {F.txtSTitle, F.txtSArtist, F.txtSAlbum, F.txtSLyrics}
+            T.Text = ""
+        Next
+    End Sub
+
+    Private Function Titles(ByVal LV As ListView, Optional ByVal Column As Integer = 0) As String()
+        Return LV.Items.Cast(Of ListViewItem).Select(Function(I) I.SubItems(Column).Text).ToArray
+    End Function
+
+    Private Function Field(ByVal Name As String) As Object
+        Return GetType(frmLyrical).GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(F)
+    End Function
+
+    Private Sub Search(ByVal Field As TextBox, ByVal Text As String)
+        Field.Text = Text
+        F.btnSearch.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub SearchesByEachFieldAndSortsByColumn()
+        NewSong("Be Thou My Vision", "Be thou my vision, O Lord of my heart")
+        NewSong("Amazing Grace", "Amazing grace, how sweet the sound")
+        NewSong("Abide With Me", "Abide with me, fast falls the eventide")
+        Search(F.txtSTitle, "a")
+        Assert.Equal({"Abide With Me", "Amazing Grace"}, Titles(F.lvResults))
+        F.txtSTitle.Text = ""
+        Search(F.txtSArtist, "Artist of Be")
+        Assert.Equal({"Be Thou My Vision"}, Titles(F.lvResults))
+        F.txtSArtist.Text = ""
+        Search(F.txtSLyrics, "amazing grace")
+        Assert.Equal({"Amazing Grace"}, Titles(F.lvResults))
+        F.txtSLyrics.Text = ""
+        Search(F.txtSAlbum, "Album")
+        Assert.Equal(3, F.lvResults.Items.Count)
+        Dim ColumnClick As Reflection.MethodInfo = GetType(ListView).GetMethod("OnColumnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        ColumnClick.Invoke(F.lvResults, {New ColumnClickEventArgs(0)})
+        Assert.Equal({"Abide With Me", "Amazing Grace", "Be Thou My Vision"}, Titles(F.lvResults))
+        ColumnClick.Invoke(F.lvResults, {New ColumnClickEventArgs(0)})
+        Assert.Equal({"Be Thou My Vision", "Amazing Grace", "Abide With Me"}, Titles(F.lvResults))
+        ColumnClick.Invoke(F.lvResults, {New ColumnClickEventArgs(1)})
+        Assert.Equal({"Artist of Abide With Me", "Artist of Amazing Grace", "Artist of Be Thou My Vision"}, Titles(F.lvResults, 1))
+    End Sub
+
+    <Fact>
+    Public Sub AddsAResultToThePlaylistAndDeletesOneAfterConfirmation()
+        NewSong("Amazing Grace")
+        NewSong("Abide With Me")
+        Search(F.txtSTitle, "A")
+        F.lvResults.Items(1).Selected = True
+        F.mnuAdd.PerformClick()
+        Assert.Equal({"Amazing Grace"}, Titles(F.lvPlaylist, 1))
+        F.lvResults.Items(0).Selected = True
+        Using Answer As New DialogAnswerer(DialogResult.No)
+            F.mnuDelete.PerformClick()
+            Assert.Contains(Answer.Seen, Function(S) S.StartsWith("Delete A Song"))
+        End Using
+        Assert.Equal(2, F.lvResults.Items.Count)
+        Using Answer As New DialogAnswerer(DialogResult.Yes)
+            F.mnuDelete.PerformClick()
+        End Using
+        Assert.Equal({"Amazing Grace"}, Titles(F.lvResults))
+        Search(F.txtSTitle, "A")
+        Assert.Equal({"Amazing Grace"}, Titles(F.lvResults))
+    End Sub
+
+    <Fact>
+    Public Sub PlaylistIsSavedLoadedAndMoved()
+        For Each T As String In {"One", "Two", "Three"}
+            F.AddSong(NewSong(T))
+        Next
+        F.lvPlaylist.Items(0).Selected = True
+        F.mnuMoveDown.PerformClick()
+        Assert.Equal({"Two", "One", "Three"}, Titles(F.lvPlaylist, 1))
+        F.lvPlaylist.SelectedItems.Clear()
+        F.lvPlaylist.Items(2).Selected = True
+        F.mnuMoveUp.PerformClick()
+        Assert.Equal({"Two", "Three", "One"}, Titles(F.lvPlaylist, 1))
+        Dim FName As String = IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString & ".lpl")
+        F.SavePlaylist(FName)
+        F.lvPlaylist.Items.Clear()
+        F.LoadPlaylist(FName)
+        Assert.Equal({"Two", "Three", "One"}, Titles(F.lvPlaylist, 1))
+        F.lvPlaylist.SelectedItems.Clear()
+        F.lvPlaylist.Items(1).Selected = True
+        F.mnuRemove.PerformClick()
+        Assert.Equal({"Two", "One"}, Titles(F.lvPlaylist, 1))
+    End Sub
+
+    <Fact>
+    Public Sub SelectionFillsTheEditorAndApplySavesIt()
+        Dim ID As Integer = NewSong("Amazing Grace", "Amazing grace, how sweet the sound")
+        F.AddSong(ID)
+        F.lvPlaylist.Items(0).Selected = True
+        Assert.Equal("Amazing Grace", F.txtTitle.Text)
+        Assert.Contains("how sweet the sound", F.rtfEditor.RTFObject.Text)
+        F.txtTitle.Text = "Amazing Grace (My Chains Are Gone)"
+        F.txtNotes.Text = "Key of G"
+        F.btnApply.PerformClick()
+        Assert.Equal("Amazing Grace (My Chains Are Gone)", F.lvPlaylist.Items(0).SubItems(1).Text)
+        Dim Saved As New clsSong(ID)
+        Assert.Equal("Amazing Grace (My Chains Are Gone)", Saved.Title)
+        Assert.Equal("Key of G", Saved.Notes)
+        Assert.Contains("how sweet the sound", Saved.Lyrics)
+        F.btnAddTitle.PerformClick()
+        Assert.StartsWith("Amazing Grace (My Chains Are Gone)", F.rtfEditor.RTFObject.Text)
+    End Sub
+
+    <Fact>
+    Public Sub ShowPutsTheSongOnTheTimelineAndScrollStopsAtEachVerse()
+        F.AddSong(NewSong("Verses", ThreeVerses))
+        F.AddSong(NewSong("Next Song", "Next song" & vbCrLf))
+        F.lvPlaylist.Items(0).Selected = True
+        F.btnShow.PerformClick()
+        ' The window lays itself out before the user scrolls.
+        For I As Integer = 1 To 20
+            Application.DoEvents()
+        Next
+        Assert.Equal("SHOWING", F.lvPlaylist.Items(0).Text)
+        Assert.Contains("Second verse", F.rtfText.Text)
+        Assert.Contains("Second verse", F.rtfPreview.Text)
+        ' The top, below the blank panel, and the start of verses two and three.
+        Assert.Equal(4, CType(Field("SlideStops"), ArrayList).Count)
+        Dim Stops As New List(Of Integer)
+        For I As Integer = 1 To 3
+            F.ScrollDown()
+                Stops.Add(F.sldA.SlideTop)
+        Next
+        Assert.Equal(CType(Field("SlideStops"), ArrayList).Cast(Of String).Skip(1).ToArray, Stops.Select(Function(S) "P" & S).ToArray)
+        F.ScrollUp()
+        Assert.Equal("P" & F.sldA.SlideTop, CType(Field("SlideStops"), ArrayList)(2))
+        ' Past the end the playlist moves on to the next song, and back again.
+        F.sldA.SlideVValue = 1
+        F.ScrollDown()
+        Assert.Equal("SHOWING", F.lvPlaylist.Items(1).Text)
+        Assert.Equal("Next Song", curSong.Title)
+        F.ChangeSelection(1)
+        Assert.Equal("Verses", curSong.Title)
+    End Sub
+
+    <Fact>
+    Public Sub ExportsTheResultsAndImportsThem()
+        NewSong("Amazing Grace", "Amazing grace, how sweet the sound")
+        NewSong("Abide With Me", "Abide with me")
+        Search(F.txtSTitle, "A")
+        Dim FName As String = IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString & ".lf")
+        Using Answer As New DialogAnswerer(DialogResult.OK)
+            ExportData(CStr(Field("SearchSQL")), FName)
+            Assert.Contains(Answer.Seen, Function(S) S.Contains("Export Complete"))
+            Dim RS As New clsSQLRecordset(MyCon)
+            RS.Execute("Delete From Songs")
+            ImportData(FName)
+            Assert.Contains(Answer.Seen, Function(S) S.Contains("Import Complete"))
+        End Using
+        Assert.DoesNotContain("Amazing", IO.File.ReadAllText(FName))
+        Search(F.txtSTitle, "A")
+        Assert.Equal({"Abide With Me", "Amazing Grace"}, Titles(F.lvResults))
+        Assert.Equal("Amazing grace, how sweet the sound", New clsSong(CInt(F.lvResults.Items(1).Tag)).Lyrics)
+    End Sub
+
+    <Fact>
+    Public Sub ListsBackgroundsAndDeletesOne()
+        IO.Directory.CreateDirectory("Backgrounds")
+        Using B As New Bitmap(40, 30)
+            B.Save(IO.Path.Combine("Backgrounds", "Sunrise.jpg"), Imaging.ImageFormat.Jpeg)
+        End Using
+        IO.File.WriteAllLines(IO.Path.Combine("Backgrounds", "Sunrise.INI"), {"IMAGE|Sunrise.jpg", "LEFT|0.1", "TOP|0.1", "WIDTH|0.8", "HEIGHT|0.8", "BACKGROUND|0-0-64"})
+        F.LoadBackgroundIcons()
+        Assert.Equal({"No Background", "Sunrise"}, Titles(F.lvBackgrounds))
+        F.lvBackgrounds.Items(1).Selected = True
+        Using Answer As New DialogAnswerer(DialogResult.OK)
+            F.mnuBGDelete.PerformClick()
+        End Using
+        Assert.Equal({"No Background"}, Titles(F.lvBackgrounds))
+        Assert.False(IO.File.Exists(IO.Path.Combine("Backgrounds", "Sunrise.INI")))
+    End Sub
+End Class
