@@ -178,12 +178,49 @@ Public Class MainWindowTests
         End Using
         IO.File.WriteAllLines(IO.Path.Combine("Backgrounds", "Sunrise.INI"), {"IMAGE|Sunrise.jpg", "LEFT|0.1", "TOP|0.1", "WIDTH|0.8", "HEIGHT|0.8", "BACKGROUND|0-0-64"})
         F.LoadBackgroundIcons()
-        Assert.Equal({"No Background", "Sunrise"}, Titles(F.lvBackgrounds))
-        F.lvBackgrounds.Items(1).Selected = True
+        Assert.Equal("No Background", Titles(F.lvBackgrounds)(0))
+        Assert.Contains("Sunrise", Titles(F.lvBackgrounds))
+        F.lvBackgrounds.Items(Array.IndexOf(Titles(F.lvBackgrounds), "Sunrise")).Selected = True
         Using Answer As New DialogAnswerer(DialogResult.OK)
             F.mnuBGDelete.PerformClick()
         End Using
-        Assert.Equal({"No Background"}, Titles(F.lvBackgrounds))
+        Assert.DoesNotContain("Sunrise", Titles(F.lvBackgrounds))
         Assert.False(IO.File.Exists(IO.Path.Combine("Backgrounds", "Sunrise.INI")))
+    End Sub
+
+    <Fact>
+    Public Sub NewBackgroundIsSavedAndListed()
+        Dim Gen As New frmBackGenerator
+        Gen.Show()
+        Dim Img As New Bitmap(320, 240)
+        Graphics.FromImage(Img).Clear(Color.SteelBlue)
+        GetType(frmBackGenerator).GetField("IMG", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Gen, Img)
+        Gen.txtName.Text = "Steel"
+        Gen.btnSave.PerformClick()
+        Gen.Close()
+        F.LoadBackgroundIcons()
+        Assert.Contains("Steel", Titles(F.lvBackgrounds))
+        Assert.Equal(320, Image.FromFile(IO.Path.Combine("Backgrounds", "Steel.jpg")).Width)
+        Assert.Contains("BACKGROUND|", IO.File.ReadAllText(IO.Path.Combine("Backgrounds", "Steel.INI")))
+    End Sub
+
+    <Fact>
+    Public Sub ProjectionWindowFollowsTheSongAndScrollsWithTheKeys()
+        F.AddSong(NewSong("Verses", ThreeVerses))
+        F.mnuOpenProjection.PerformClick()
+        Dim P As frmPreview = Application.OpenForms.OfType(Of frmPreview).Last
+        Assert.Equal("PROJECTION WINDOW", P.Text)
+        Dim KeyDown As Reflection.MethodInfo = GetType(frmPreview).GetMethod("ACTION_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        ' With nothing showing, Down shows the first song and scrolls it.
+        KeyDown.Invoke(P, {P, New KeyEventArgs(Keys.Down)})
+        Assert.Equal("Verses", curSong.Title)
+        Assert.Contains("Second verse", P.rtfPreview.Text)
+        Assert.True(F.sldA.SlideTop > 0)
+        P.DoResize()
+        Assert.Equal(FormBorderStyle.None, P.FormBorderStyle)
+        Assert.Equal(GetScreenDims(P, False).Width, P.Width)
+        P.DoResize()
+        KeyDown.Invoke(P, {P, New KeyEventArgs(Keys.Escape)})
+        Assert.True(P.IsDisposed)
     End Sub
 End Class

@@ -9,7 +9,6 @@ Public Class StartTests
         Print(I, "GUID" & Chr(18) & DateEncrypt(Installed) & Chr(18) & DateEncrypt(Used))
         FileClose(I)
         Dim Vals() As String = GetFileAsString(FName).Split(Chr(18))
-        Console.WriteLine(String.Join(",", Vals.Select(Function(V) String.Join(" ", V.Select(Function(C) AscW(C).ToString)))))
         Assert.Equal("GUID", Vals(0))
         Assert.Equal(Installed, DateDecrypt(Vals(1)))
         Assert.Equal(Used, DateDecrypt(Vals(2)))
@@ -37,5 +36,35 @@ Public Class MainWindowStartTests
         LoadObjPos(F.pnlPlaylist)
         Assert.Equal(Width + 40, F.pnlPlaylist.Width)
         Assert.Equal(CStr(Width + 40), GetSettingValue("pnlPlaylist", "WIDTH"))
+    End Sub
+
+    <Fact>
+    Public Sub WindowsOpenWithTheirResources()
+        MainWindow.Open()
+        For Each W As Form In {New frmCCLI, New frmPreview, New frmBackGenerator, New frmEULA}
+            W.Show()
+            Application.DoEvents()
+            W.Close()
+        Next
+        Dim Editor As New RTFEditControl.ctlRTFEditor
+        Assert.Equal(32, Editor.toolbarImageList.Images.Count)
+    End Sub
+
+    <Fact>
+    Public Sub NagCountsDownAndUnlocks()
+        Dim F As frmLyrical = MainWindow.Open()
+        F.pnlPlaylist.Enabled = False
+        F.mnuImport.Enabled = False
+        Dim Nag As New frmNag With {.TimeToWait = 2}
+        Nag.Show()
+        Assert.NotNull(Nag.BackgroundImage)
+        Dim Until As Date = Now.AddSeconds(10)
+        Do Until Nag.IsDisposed OrElse Now > Until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Assert.True(Nag.IsDisposed)
+        Assert.True(F.pnlPlaylist.Enabled)
+        Assert.True(F.mnuImport.Enabled)
     End Sub
 End Class
