@@ -1102,6 +1102,7 @@ Inherits System.Windows.Forms.Form
         Me.rtfText.Cursor = System.Windows.Forms.Cursors.Cross
         Me.rtfText.Dock = System.Windows.Forms.DockStyle.Fill
         Me.rtfText.Location = New System.Drawing.Point(0, 0)
+        Me.rtfText.ForeColor = System.Drawing.Color.White
         Me.rtfText.Name = "rtfText"
         Me.rtfText.ReadOnly = True
         Me.rtfText.ScrollBars = System.Windows.Forms.RichTextBoxScrollBars.None
@@ -1248,7 +1249,7 @@ Inherits System.Windows.Forms.Form
         Me.rtfPreview.BorderStyle = System.Windows.Forms.BorderStyle.None
         Me.rtfPreview.Cursor = System.Windows.Forms.Cursors.NoMove2D
         Me.rtfPreview.DetectUrls = False
-        Me.rtfPreview.ForeColor = System.Drawing.Color.Red
+        Me.rtfPreview.ForeColor = System.Drawing.Color.White
         Me.rtfPreview.Location = New System.Drawing.Point(8, 8)
         Me.rtfPreview.Name = "rtfPreview"
         Me.rtfPreview.ReadOnly = True

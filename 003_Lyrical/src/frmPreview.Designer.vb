@@ -51,7 +51,7 @@ Partial Class frmPreview
         Me.rtfPreview.BorderStyle = System.Windows.Forms.BorderStyle.None
         Me.rtfPreview.Cursor = System.Windows.Forms.Cursors.NoMove2D
         Me.rtfPreview.DetectUrls = False
-        Me.rtfPreview.ForeColor = System.Drawing.Color.Red
+        Me.rtfPreview.ForeColor = System.Drawing.Color.White
         Me.rtfPreview.Location = New System.Drawing.Point(8, 8)
         Me.rtfPreview.Name = "rtfPreview"
         Me.rtfPreview.ReadOnly = True

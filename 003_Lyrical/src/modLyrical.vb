@@ -615,7 +615,7 @@ Nxt:
 
     Public Function SetRTFColorTable(ByVal RTF As String, ByVal ColorTable As String) As String
         Dim RS As Integer = RTF.ToLower.IndexOf(("{\colortbl"))
-        If RS = -1 Then Exit Function
+        If RS = -1 Then Return RTF
         Dim RE As Integer = RTF.IndexOf("}", RS)
         SetRTFColorTable = (RTF.Substring(0, RS) + ColorTable + RTF.Substring(RE + 1))
     End Function
