@@ -331,7 +331,7 @@ Public Class WaveIn
 
 
     Private Structure WAVEHDR
-        Public lpData As Int32        ' = pass the pointer to data-buffer 
+        Public lpData As Int64        ' = pass the pointer to data-buffer 
         ' = to your string here
         Public dwBufferLength As Int32   ' max length of buffer 
         Public dwBytesRecorded As Int32  ' how many bytes were received, 
@@ -761,10 +761,9 @@ Exit_Function:
             m_waveHeaders(nIndex).dwBufferLength = m_nBufferRecordingSize
             m_waveHeaders(nIndex).dwFlags = 0
             m_waveHeaders(nIndex).dwLoops = 0
-            ' The buffer address is stored as Int32 to match the 32-bit WAVEHDR layout above, so
-            ' this relies on a 32-bit process. ToInt32 throws OverflowException for an address
-            ' that does not fit.
-            m_waveHeaders(nIndex).lpData = CType(Marshal.AllocHGlobal(m_nBufferRecordingSize), IntPtr).ToInt32
+            ' The buffer address is stored as Int64 in the WAVEHDR layout above, so it fits a
+            ' 64-bit process.
+            m_waveHeaders(nIndex).lpData = CType(Marshal.AllocHGlobal(m_nBufferRecordingSize), IntPtr).ToInt64
 
         Next
 

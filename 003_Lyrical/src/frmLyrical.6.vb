@@ -360,9 +360,10 @@ Partial Public Class frmLyrical
         G.Clear(Color.Black)
 
 
-        ' 8-bit samples are unsigned with silence at 128. A peak of 192 gives (64 / 128) * 100 =
-        ' 50. A peak below 128 gives a negative value, which no Case below matches.
-        Set2 = ((Set2 - 128) / 128) * 100
+        ' 8-bit samples are unsigned with silence at 128, so the full-scale peak 255 gives 100. A
+        ' peak of 192 gives (64 / 127) * 100 = 50. A peak below 128 gives a negative value, which
+        ' no Case below matches.
+        Set2 = ((Set2 - 128) / 127) * 100
 
         Select Case Set2
             Case 0 To 20

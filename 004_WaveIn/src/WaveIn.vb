@@ -255,11 +255,11 @@ Public Class WaveIn
     End Structure
 
     ''' <summary>
-    ''' Pointer and length fields are Int32, which matches the header layout in a 32-bit process
-    ''' only.
+    ''' The pointer is an Int64, which holds an address of a 64-bit process; the length fields are
+    ''' Int32.
     ''' </summary>
     Private Structure WAVEHDR
-        Public lpData As Int32
+        Public lpData As Int64
         Public dwBufferLength As Int32
         Public dwBytesRecorded As Int32
         Public dwUser As Int32
@@ -583,7 +583,7 @@ Public Class WaveIn
         End If
 
         For I = 0 To BUFFERS
-            ' lpData was stored as Int32 when allocated, so it is wrapped back into an IntPtr to
+            ' lpData was stored as Int64 when allocated, so it is wrapped back into an IntPtr to
             ' free it.
             Dim tmpPtr As New IntPtr(m_waveHeaders(I).lpData)
             ' The header is unprepared before its memory is released, so winmm no longer refers to
@@ -647,7 +647,7 @@ Public Class WaveIn
             m_waveHeaders(I).dwLoops = 0
             ' The memory comes from the unmanaged heap, so its address never moves while the
             ' device fills it. It is freed only in StopRecording.
-            m_waveHeaders(I).lpData = Marshal.AllocHGlobal(m_nBufferRecordingSize).ToInt32
+            m_waveHeaders(I).lpData = Marshal.AllocHGlobal(m_nBufferRecordingSize).ToInt64
         Next
         ' Every header is prepared before any is queued. A failure stops at the first bad header
         ' and leaves the others as they are.
