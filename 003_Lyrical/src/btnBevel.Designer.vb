@@ -32,6 +32,8 @@ Partial Class btnBevel
         _Text = MyBase.Text
         _Font = MyBase.Font
         _Backcolor = MyBase.BackColor
+        ' A press and release is what raises Click, since OnMouseUp raises it only with this set.
+        _UseMouseDown = True
         AddHandler MyBase.SizeChanged, AddressOf Me.SizeChanged
         AddHandler MyBase.EnabledChanged, AddressOf Me.EnabledChanged
         AddHandler MyBase.LocationChanged, AddressOf Me.LocationChanged
