@@ -60,10 +60,9 @@ Public Class ctlRTFEditor
         Dim newfont As System.Drawing.Font
         Dim SelPos As Integer = rtf.SelectionStart
         Dim SelLen As Integer = rtf.SelectionLength
-        Dim tTxt As New RichTextBox
-        ' Formatting is done on this hidden copy and then assigned back, so the visible box is
-        ' redrawn once.
-        tTxt.Rtf = rtf.Rtf
+        ' Formatting is done on the box itself: a copy assigned back through Rtf would lose fonts
+        ' and half-point sizes, which Mono's RTF reader does not keep.
+        Dim tTxt As RichTextBox = rtf
 
         ' Any failing step, such as a character whose font can't be read, is skipped and the rest
         ' carries on.
@@ -89,8 +88,7 @@ Public Class ctlRTFEditor
                     newfont = tTxt.SelectionFont
                     tTxt.SelectionFont = New System.Drawing.Font(newfont.Name, newfont.Size, NewStyle)
                 Next
-                ' Assigning Rtf resets the caret, so the old selection is restored after it.
-                rtf.Rtf = tTxt.Rtf
+                ' The loop moves the caret, so the old selection is restored after it.
                 rtf.SelectionStart = SelPos
                 rtf.SelectionLength = SelLen
 
@@ -101,7 +99,6 @@ Public Class ctlRTFEditor
                     newfont = tTxt.SelectionFont
                     tTxt.SelectionFont = New System.Drawing.Font(newfont.Name, newfont.Size, NewStyle)
                 Next
-                rtf.Rtf = tTxt.Rtf
                 rtf.SelectionStart = SelPos
                 rtf.SelectionLength = SelLen
 
@@ -112,7 +109,6 @@ Public Class ctlRTFEditor
                     newfont = tTxt.SelectionFont
                     tTxt.SelectionFont = New System.Drawing.Font(newfont.Name, newfont.Size, NewStyle)
                 Next
-                rtf.Rtf = tTxt.Rtf
                 rtf.SelectionStart = SelPos
                 rtf.SelectionLength = SelLen
 
@@ -123,7 +119,6 @@ Public Class ctlRTFEditor
                     tTxt.SelectionLength = 1
                     tTxt.SelectionColor = Clr
                 Next
-                rtf.Rtf = tTxt.Rtf
                 rtf.SelectionStart = SelPos
                 rtf.SelectionLength = SelLen
 
@@ -137,7 +132,6 @@ Public Class ctlRTFEditor
                     newfont = tTxt.SelectionFont
                     tTxt.SelectionFont = New System.Drawing.Font(newfont.Name, NewSize, newfont.Style)
                 Next
-                rtf.Rtf = tTxt.Rtf
                 rtf.SelectionStart = SelPos
                 rtf.SelectionLength = SelLen
 
@@ -150,7 +144,6 @@ Public Class ctlRTFEditor
                     ' size reaches 500.
                     If newfont.Size < 500 Then tTxt.SelectionFont = New System.Drawing.Font(newfont.Name, newfont.Size + 0.5F, newfont.Style)
                 Next
-                rtf.Rtf = tTxt.Rtf
                 rtf.SelectionStart = SelPos
                 rtf.SelectionLength = SelLen
 
@@ -162,7 +155,6 @@ Public Class ctlRTFEditor
                     ' Stops above 0.5 so the size never reaches zero, which a Font can't have.
                     If newfont.Size > 0.5 Then tTxt.SelectionFont = New System.Drawing.Font(newfont.Name, newfont.Size - 0.5F, newfont.Style)
                 Next
-                rtf.Rtf = tTxt.Rtf
                 rtf.SelectionStart = SelPos
                 rtf.SelectionLength = SelLen
 
@@ -196,7 +188,6 @@ Public Class ctlRTFEditor
 
         End Select
 
-        tTxt.Dispose()
 
     End Sub
 
@@ -281,9 +272,8 @@ Public Class ctlRTFEditor
         Dim SelPos As Integer = rtf.SelectionStart
         Dim SelLen As Integer = rtf.SelectionLength
         Dim tMenu As MenuItem = CType(sender, MenuItem)
-        Dim tTxt As New RichTextBox
+        Dim tTxt As RichTextBox = rtf
         Dim i As Integer
-        tTxt.Rtf = rtf.Rtf
 
         On Error Resume Next
 
@@ -295,11 +285,8 @@ Public Class ctlRTFEditor
             ' Only the family changes; each character keeps its size and style.
             tTxt.SelectionFont = New System.Drawing.Font(tMenu.Text, NewFont.Size, NewFont.Style)
         Next
-        rtf.Rtf = tTxt.Rtf
         rtf.SelectionStart = SelPos
         rtf.SelectionLength = SelLen
-
-        tTxt.Dispose()
     End Sub
 
     Private Sub mnuPaste_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPaste.Click

@@ -25,10 +25,15 @@ Public Class DialogAnswerer
     Implements IDisposable
     Public ReadOnly Seen As New List(Of String)
     Public Answer As DialogResult
+    Private ReadOnly Act As Action(Of Form)
     Private WithEvents Tick As New Timer With {.Interval = 50}
 
-    Public Sub New(ByVal Answer As DialogResult)
+    ''' <summary>
+    ''' Act, where given, does what the user does in the dialog before answering it.
+    ''' </summary>
+    Public Sub New(ByVal Answer As DialogResult, Optional ByVal Act As Action(Of Form) = Nothing)
         Me.Answer = Answer
+        Me.Act = Act
         Tick.Start()
     End Sub
 
@@ -44,6 +49,7 @@ Public Class DialogAnswerer
         For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
             If F.Modal AndAlso F.Visible Then
                 Seen.Add(F.Text & ": " & Texts(F).Trim)
+                If Act IsNot Nothing Then Act(F)
                 F.DialogResult = Answer
             End If
         Next
