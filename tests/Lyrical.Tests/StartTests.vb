@@ -21,7 +21,8 @@ Public Class MainWindowStartTests
         Dim F As frmLyrical = MainWindow.Open()
         Assert.Contains(StartDialogs, Function(S) S.StartsWith("End User License Agreement"))
         Assert.Equal("TRUE", GetSettingValue("LYRICAL", "EULA"))
-        Assert.Contains(StartDialogs, Function(S) S.StartsWith("NOT REGISTERED: You have 30 days left"))
+        ' The trial runs from the day this machine first started the program.
+        Assert.Contains(StartDialogs, Function(S) Text.RegularExpressions.Regex.IsMatch(S, "^NOT REGISTERED: You have \d+ days left"))
         Assert.Equal("LYRICAL    ver: 2006.08.01A", F.Text)
         Assert.StartsWith("SEARCH", F.lblTitle.Text)
     End Sub
