@@ -705,7 +705,7 @@ Nxt:
             Do Until RS = ""
                 Select Case Right(RS.ToUpper, 4)
                     Case ".JPG", ".BMP", ".GIF", ".PNG", ".TIF"
-                        Images.add(Path + RS, New Bitmap(Path + RS))
+                        Images.add(Path + RS, New Bitmap((Path + RS).Replace("\"c, IO.Path.DirectorySeparatorChar)))
                         Lyrics += RS + vbNewLine + vbNewLine
                         ANX.Text = "Loading Slideshow" + vbNewLine + RS
                 End Select

@@ -223,4 +223,112 @@ Public Class MainWindowTests
         KeyDown.Invoke(P, {P, New KeyEventArgs(Keys.Escape)})
         Assert.True(P.IsDisposed)
     End Sub
+
+    <Fact>
+    Public Sub SlideshowShowsItsFolderImagesAsTheTimelineSteps()
+        Dim Folder As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString)).FullName
+        For Each C As Color In {Color.Red, Color.Blue}
+            Using B As New Bitmap(40, 30)
+                Graphics.FromImage(B).Clear(C)
+                B.Save(IO.Path.Combine(Folder, C.Name & ".jpg"), Imaging.ImageFormat.Jpeg)
+            End Using
+        Next
+        ' As Add Slideshow saves it: the folder with a trailing backslash in Notes.
+        Dim Show As New clsSong
+        Show.Title = "Slideshow - test"
+        Show.Notes = Folder & "\"
+        Show.Save()
+        F.AddSong(Show.ID)
+        F.lvPlaylist.Items(0).Selected = True
+        F.btnShow.PerformClick()
+        For I As Integer = 1 To 20
+            Application.DoEvents()
+        Next
+        Assert.Equal(2, curSong.Images.Count)
+        Assert.Contains("Blue.jpg", F.rtfText.Text)
+        Assert.False(F.rtfPreview.Visible)
+        F.ScrollDown()
+        F.ScrollDown()
+        Assert.Equal(1, CInt(GetType(frmLyrical).GetField("LastStopIndex", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(F)))
+    End Sub
+
+    <Fact>
+    Public Sub TimelineMenuSetsSpeedFadeAndJumps()
+        F.AddSong(NewSong("Verses", ThreeVerses))
+        F.lvPlaylist.Items(0).Selected = True
+        F.btnShow.PerformClick()
+        F.mnuJumpBottom.PerformClick()
+        Assert.Equal(1.0!, F.sldA.SlideVValue)
+        F.mnuJumpTop.PerformClick()
+        Assert.Equal(0, F.sldA.SlideTop)
+        ' The speed popup is horizontal from -100 to 0; the pause is its size.
+        Using Answer As New DialogAnswerer(DialogResult.OK, Sub(D) D.Controls.OfType(Of Slider.ctlSlider).First.SlideHValue = -40)
+            F.mnuSetScrollSpeed.PerformClick()
+        End Using
+        Assert.InRange(CInt(GetSettingValue("TIMELINE", "SPEED")), 38, 42)
+        F.mnuFadeOn.PerformClick()
+        Assert.True(F.mnuFadeOn.Checked)
+        Assert.True(CBool(GetSettingValue("TIMELINE", "FADE")))
+        Using Answer As New DialogAnswerer(DialogResult.OK, Sub(D) D.Controls.OfType(Of Slider.ctlSlider).First.SlideHValue = 5)
+            F.mnuFadeRate.PerformClick()
+        End Using
+        Assert.Equal(0.01, CDbl(GetSettingValue("TIMELINE", "FADERATE")), 3)
+        F.mnuFadeOff.PerformClick()
+        Assert.False(CBool(GetSettingValue("TIMELINE", "FADE")))
+        Using Answer As New DialogAnswerer(DialogResult.OK, Sub(D) D.Controls.OfType(Of Slider.ctlSlider).First.SlideHValue = 0)
+            F.mnuSetScrollSpeed.PerformClick()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AutoscrollCountsDownThePause()
+        Dim S As New clsSong
+        S.Title = "Auto"
+        S.Lyrics = ThreeVerses
+        S.AutoScroll = True
+        S.PauseLength = 2
+        S.Save()
+        F.AddSong(S.ID)
+        F.lvPlaylist.Items(0).Selected = True
+        Assert.True(F.chkAutoScroll.Checked)
+        F.btnShow.PerformClick()
+        For I As Integer = 1 To 20
+            Application.DoEvents()
+        Next
+        Assert.True(F.tmrAuto.Enabled)
+        F.tmrAuto.Enabled = False
+        Dim Tick As Reflection.MethodInfo = GetType(frmLyrical).GetMethod("tmrAuto_Tick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        ' A new song scrolls at once, then counts 2, 1 before the next scroll.
+        Tick.Invoke(F, {F.tmrAuto, EventArgs.Empty})
+        Dim First As Integer = F.sldA.SlideTop
+        Assert.True(First > 0)
+        Tick.Invoke(F, {F.tmrAuto, EventArgs.Empty})
+        Assert.Equal("2", F.sldA.SlideText)
+        Tick.Invoke(F, {F.tmrAuto, EventArgs.Empty})
+        Assert.Equal("1", F.sldA.SlideText)
+        Assert.Equal(First, F.sldA.SlideTop)
+        Tick.Invoke(F, {F.tmrAuto, EventArgs.Empty})
+        Assert.True(F.sldA.SlideTop > First)
+        F.tmrAuto.Enabled = False
+    End Sub
+
+    <Fact>
+    Public Sub ChainFieldsAndRegisterAnswerTheirClicks()
+        Dim Chain As Reflection.MethodInfo = GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim WasLinked As Boolean = Linked
+        Chain.Invoke(F.pnlChain, {EventArgs.Empty})
+        Assert.NotEqual(WasLinked, Linked)
+        Chain.Invoke(F.pnlChain, {EventArgs.Empty})
+        Assert.Equal(WasLinked, Linked)
+        Dim DoubleClick As Reflection.MethodInfo = GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        F.pnlFields.Height = 216
+        DoubleClick.Invoke(F.pnlFields, {EventArgs.Empty})
+        Assert.Equal(40, F.pnlFields.Height)
+        DoubleClick.Invoke(F.pnlFields, {EventArgs.Empty})
+        Assert.Equal(216, F.pnlFields.Height)
+        Using Answer As New DialogAnswerer(DialogResult.Cancel)
+            F.mnuReg.PerformClick()
+            Assert.Contains(Answer.Seen, Function(S) S.StartsWith("Register: Install ID: " & GuidVal))
+        End Using
+    End Sub
 End Class
