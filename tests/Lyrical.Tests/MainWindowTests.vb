@@ -181,10 +181,18 @@ Public Class MainWindowTests
         Assert.Equal("No Background", Titles(F.lvBackgrounds)(0))
         Assert.Contains("Sunrise", Titles(F.lvBackgrounds))
         F.lvBackgrounds.Items(Array.IndexOf(Titles(F.lvBackgrounds), "Sunrise")).Selected = True
+        ' A double click puts it behind the preview.
+        GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F.lvBackgrounds, {EventArgs.Empty})
+        Assert.True(UseBackground)
+        Assert.NotNull(F.pnlback.BackgroundImage)
+        Assert.Equal(Color.FromArgb(0, 0, 64).ToArgb, F.rtfPreview.BackColor.ToArgb)
         Using Answer As New DialogAnswerer(DialogResult.OK)
             F.mnuBGDelete.PerformClick()
         End Using
         Assert.DoesNotContain("Sunrise", Titles(F.lvBackgrounds))
+        F.lvBackgrounds.Items(0).Selected = True
+        GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F.lvBackgrounds, {EventArgs.Empty})
+        Assert.False(UseBackground)
         Assert.False(IO.File.Exists(IO.Path.Combine("Backgrounds", "Sunrise.INI")))
     End Sub
 
