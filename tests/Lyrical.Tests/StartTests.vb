@@ -37,6 +37,7 @@ Public Class MainWindowStartTests
         LoadObjPos(F.pnlPlaylist)
         Assert.Equal(Width + 40, F.pnlPlaylist.Width)
         Assert.Equal(CStr(Width + 40), GetSettingValue("pnlPlaylist", "WIDTH"))
+        F.pnlPlaylist.Width = Width
     End Sub
 
     <Fact>

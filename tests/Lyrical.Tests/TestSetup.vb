@@ -70,8 +70,10 @@ Public Module MainWindow
 
     Public Function Open() As frmLyrical
         If Main IsNot Nothing Then Return Main
-        IO.File.Delete("LYRICAL.ini")
-        IO.File.Delete("CURLIST.ini")
+        ' A first start: no EULA accepted, no playlist and no saved window positions.
+        For Each Saved As String In {"LYRICAL", "CURLIST", "frmLyrical", "pnlPlaylist", "pnlTimeline", "pnlTLine", "pnlRecord", "pnlPView", "pnlStartSpacer", "PLAYLIST", "TIMELINE"}
+            IO.File.Delete(Saved & ".ini")
+        Next
         SaveSettingValue("DB", "NAME", NewSongDatabase())
         Using Answer As New DialogAnswerer(DialogResult.OK)
             Main = New frmLyrical
