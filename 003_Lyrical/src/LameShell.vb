@@ -19,7 +19,6 @@ Public Class LameShell
     Public Event Done()
 
     Private Context As Threading.SynchronizationContext
-    Private Encoder As Process
 
     Public Function Start() As Boolean
         Context = If(Threading.SynchronizationContext.Current, New Threading.SynchronizationContext)
@@ -27,6 +26,7 @@ Public Class LameShell
         Info.UseShellExecute = False
         Info.CreateNoWindow = True
         Info.RedirectStandardError = True
+        Dim Encoder As Process
         Try
             Encoder = Process.Start(Info)
         Catch ex As Exception
