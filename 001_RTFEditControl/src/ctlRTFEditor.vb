@@ -403,16 +403,12 @@ Public Class ctlRTFEditor
 
     Private Sub mnuInsertTable_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuInsertTable.Click
 
-        'Get Position
-        Dim tRtf As String = rtf.Rtf
-        Dim lPos As Integer
-
-        ' The table goes just before the document's final closing brace, so it is always added at
-        ' the end whatever the caret position.
-        lPos = tRtf.LastIndexOf("}")
+        ' The table is always added at the end whatever the caret position, without reloading
+        ' the rest of the document.
+        rtf.Select(rtf.TextLength, 0)
 
         'Insert
-        rtf.Rtf = tRtf.Substring(0, lPos) & TableRTF & "}"
+        rtf.SelectedRtf = "{\rtf1\par" & TableRTF & "}"
 
     End Sub
 

@@ -91,6 +91,8 @@ Public Class frmBackGenerator
         End If
     End Sub
     Private Sub pnlSample_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pnlSample.MouseUp
+        ' The mouse-up that ends a double click keeps the colour the double click chose.
+        If e.Clicks > 1 Then Exit Sub
         DrawImage(True)
     End Sub
     Private Sub frmBackGenerator_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.SizeChanged

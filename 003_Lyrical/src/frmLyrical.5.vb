@@ -256,7 +256,7 @@ Partial Public Class frmLyrical
         rtfEditor.RTFObject.SelectionLength = 0
         ' Inserts the title and two line breaks at the start, then formats only the title
         ' characters.
-        rtfEditor.RTFObject.SelectedText = txtTitle.Text & vbCr & vbCr
+        rtfEditor.RTFObject.SelectedText = txtTitle.Text & vbCrLf & vbCrLf
         rtfEditor.RTFObject.SelectionStart = 0
         rtfEditor.RTFObject.SelectionLength = txtTitle.Text.Length
         rtfEditor.RTFObject.SelectionFont = New Font("Arial", 16, FontStyle.Bold Or FontStyle.Underline)
@@ -270,12 +270,12 @@ Partial Public Class frmLyrical
         If i = 0 Then Exit Sub
 
         Dim LS As ListViewItem
-        LS = lvPlaylist.SelectedItems(0).Clone
+        LS = lvPlaylist.SelectedItems(0)
 
-        ' The clone is inserted before the original is removed. Removing the original, now one
-        ' further down, leaves the clone in its place.
+        ' The item itself is taken out and put back one place up, still selected.
+        LS.Remove()
         lvPlaylist.Items.Insert(i - 1, LS)
-        lvPlaylist.Items(i + 1).Remove()
+        LS.Selected = True
 
     End Sub
     Private Sub mnuMoveDown_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMoveDown.Click
@@ -284,12 +284,13 @@ Partial Public Class frmLyrical
         If i = lvPlaylist.Items.Count - 1 Then Exit Sub
 
         Dim LS As ListViewItem
-        LS = lvPlaylist.SelectedItems(0).Clone
+        LS = lvPlaylist.SelectedItems(0)
 
-        ' The offset is i + 2 because the original still occupies index i. For A,B,C moving A
-        ' down, this gives A,B,A',C and then B,A',C.
-        lvPlaylist.Items.Insert(i + 2, LS)
-        lvPlaylist.Items(i).Remove()
+        ' Once the item is taken out, index i + 1 is one place below where it was. For A,B,C
+        ' moving A down, this gives B,C and then B,A,C.
+        LS.Remove()
+        lvPlaylist.Items.Insert(i + 1, LS)
+        LS.Selected = True
     End Sub
     Private Sub mnuRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRemove.Click
         If lvPlaylist.SelectedItems.Count = 0 Then Exit Sub

@@ -147,6 +147,13 @@ Public Class SongService
         Return New HttpResponse("<html><body>" & Body & "</body></html>")
     End Function
 
+    ''' <summary>
+    ''' Encodes text for a page, with apostrophes left as they are, as the program reads them.
+    ''' </summary>
+    Private Shared Function Html(ByVal Text As String) As String
+        Return Web.HttpUtility.HtmlEncode(Text).Replace("&#39;", "'")
+    End Function
+
     Private Function LoggedIn(ByVal Request As HttpRequest) As Boolean
         Dim Cookie As String = Nothing
         If Not Request.Headers.TryGetValue("Cookie", Cookie) Then Return False
@@ -164,7 +171,7 @@ Public Class SongService
                     SyncLock Sessions
                         Sessions.Add(Session)
                     End SyncLock
-                    Dim Welcome As HttpResponse = Page("<h1>Resource Menu</h1><p>Welcome, " & Web.HttpUtility.HtmlEncode(Request.Form("LoginID")) & "</p>")
+                    Dim Welcome As HttpResponse = Page("<h1>Resource Menu</h1><p>Welcome, " & Html(Request.Form("LoginID")) & "</p>")
                     Welcome.Cookie = Session
                     Return Welcome
                 End If
@@ -177,15 +184,15 @@ Public Class SongService
                 Dim Number As Integer = If(Request.Form("resetPage") = "yes", 1, CInt(Val(Request.Form("SSLSResultspage"))))
                 Dim Rows As New Text.StringBuilder("<table>")
                 For Each S As String() In Found.Skip((Number - 1) * PageSize).Take(PageSize)
-                    Rows.Append("<tr><td><a href=""dsp_SongDetail.cfm?song_id=" & S(1) & """>" & Web.HttpUtility.HtmlEncode(S(2)) & "</a></td><td nowrap>" & Web.HttpUtility.HtmlEncode(S(3)) & "</td><td nowrap>" & Web.HttpUtility.HtmlEncode(S(4)) & "</td></tr>")
+                    Rows.Append("<tr><td><a href=""dsp_SongDetail.cfm?song_id=" & S(1) & """>" & Html(S(2)) & "</a></td><td nowrap>" & Html(S(3)) & "</td><td nowrap>" & Html(S(4)) & "</td></tr>")
                 Next
                 Return Page(Rows.ToString & "</table><p>Page " & Number & " of " & Math.Ceiling(Found.Count / PageSize) & "</p>")
             Case "/ccli_services/songselect/dsp_songdetail.cfm"
                 If Not LoggedIn(Request) Then Return Page("<h1>Log In</h1><p>Please log in to see lyrics.</p>")
                 Dim Song As String() = Songs.FirstOrDefault(Function(S) S(1) = Request.Query("song_id"))
                 If Song Is Nothing OrElse Song.Length < 6 OrElse Song(5) = "" Then Return Page("<table><tr><td>Song Details</td></tr></table><p>Lyrics for this song are unavailable at this time.</p>")
-                Dim Lyrics As String = String.Join("", Song(5).Split("|"c).Select(Function(L) "<p>" & If(L = "", "&nbsp;", Web.HttpUtility.HtmlEncode(L)) & "</p>"))
-                Return Page("<table><tr><td>" & Web.HttpUtility.HtmlEncode(Song(2)) & "</td></tr></table><table><tr><td><div class=""LyricContent"">" & Lyrics & "</div></td></tr></table>")
+                Dim Lyrics As String = String.Join("", Song(5).Split("|"c).Select(Function(L) "<p>" & If(L = "", "&nbsp;", Html(L)) & "</p>"))
+                Return Page("<table><tr><td>" & Html(Song(2)) & "</td></tr></table><table><tr><td><div class=""LyricContent"">" & Lyrics & "</div></td></tr></table>")
         End Select
         Return New HttpResponse("404 Not Found", Text.Encoding.ASCII.GetBytes("Not Found"))
     End Function

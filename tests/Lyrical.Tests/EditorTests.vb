@@ -101,12 +101,17 @@ Public Class EditorTests
 
     <Fact>
     Public Sub InsertTableAddsATableAtTheEnd()
+        Editor.RTFObject.Select(0, 5)
+        Editor.RTFObject.SelectionFont = New Font(FontFamily.GenericSerif, 10.5, FontStyle.Bold)
+        Editor.RTFObject.Select(6, 5)
+        Editor.RTFObject.SelectionFont = New Font(FontFamily.GenericMonospace, 16, FontStyle.Italic)
         Editor.RTFObject.Select(0, 0)
         Editor.mnuInsertTable.PerformClick()
-        Assert.StartsWith("Hello World", Editor.RTFObject.Text)
-        Assert.Contains("Column 1", Editor.RTFObject.Text)
+        Assert.StartsWith("Hello World" & vbLf & "Column 1", Editor.RTFObject.Text)
         Assert.Contains("Column 2", Editor.RTFObject.Text)
-        Assert.True(Editor.RTFObject.Text.IndexOf("Column 1") > Editor.RTFObject.Text.IndexOf("World"))
+        ' The earlier text keeps its fonts, sizes and styles.
+        Assert.Equal(New Font(FontFamily.GenericSerif, 10.5, FontStyle.Bold), FontAt(1))
+        Assert.Equal(New Font(FontFamily.GenericMonospace, 16, FontStyle.Italic), FontAt(8))
     End Sub
 
     <Fact>

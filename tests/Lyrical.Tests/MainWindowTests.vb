@@ -81,13 +81,18 @@ Public Class MainWindowTests
         For Each T As String In {"One", "Two", "Three"}
             F.AddSong(NewSong(T))
         Next
-        F.lvPlaylist.Items(0).Selected = True
+        Dim Moved As ListViewItem = F.lvPlaylist.Items(0)
+        Moved.Selected = True
         F.mnuMoveDown.PerformClick()
         Assert.Equal({"Two", "One", "Three"}, Titles(F.lvPlaylist, 1))
+        ' The row itself moves, with its title and its song, and stays selected.
+        Assert.Same(Moved, F.lvPlaylist.SelectedItems(0))
+        Assert.Equal("One", CType(Moved.Tag, clsSong).Title)
         F.lvPlaylist.SelectedItems.Clear()
         F.lvPlaylist.Items(2).Selected = True
         F.mnuMoveUp.PerformClick()
         Assert.Equal({"Two", "Three", "One"}, Titles(F.lvPlaylist, 1))
+        Assert.Equal("Three", CType(F.lvPlaylist.SelectedItems(0).Tag, clsSong).Title)
         Dim FName As String = IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString & ".lpl")
         F.SavePlaylist(FName)
         F.lvPlaylist.Items.Clear()
@@ -115,7 +120,9 @@ Public Class MainWindowTests
         Assert.Equal("Key of G", Saved.Notes)
         Assert.Contains("how sweet the sound", Saved.Lyrics)
         F.btnAddTitle.PerformClick()
-        Assert.StartsWith("Amazing Grace (My Chains Are Gone)", F.rtfEditor.RTFObject.Text)
+        F.btnApply.PerformClick()
+        ' The title stands on a line of its own, with a blank line before the lyrics.
+        Assert.Matches("Gone\)(\\\w+)*\s*\\par\s*\\par\s*Amazing grace", New clsSong(ID).Lyrics)
     End Sub
 
     <Fact>
@@ -203,13 +210,19 @@ Public Class MainWindowTests
         Dim Img As New Bitmap(320, 240)
         Graphics.FromImage(Img).Clear(Color.SteelBlue)
         GetType(frmBackGenerator).GetField("IMG", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Gen, Img)
+        ' A colour chosen by a double click is kept by the mouse-up that ends it.
+        Gen.pnlSample.BackColor = Color.Blue
+        Using Answer As New DialogAnswerer(DialogResult.OK)
+            GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Gen.pnlSample, {EventArgs.Empty})
+        End Using
+        GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Gen.pnlSample, {New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0)})
         Gen.txtName.Text = "Steel"
         Gen.btnSave.PerformClick()
         Gen.Close()
         F.LoadBackgroundIcons()
         Assert.Contains("Steel", Titles(F.lvBackgrounds))
         Assert.Equal(320, Image.FromFile(IO.Path.Combine("Backgrounds", "Steel.jpg")).Width)
-        Assert.Contains("BACKGROUND|", IO.File.ReadAllText(IO.Path.Combine("Backgrounds", "Steel.INI")))
+        Assert.Contains("BACKGROUND|0-0-255", IO.File.ReadAllText(IO.Path.Combine("Backgrounds", "Steel.INI")))
     End Sub
 
     <Fact>
