@@ -36,11 +36,12 @@ Public Class WaveIn
     End Enum
 
     ''' <summary>
-    ''' Values returned by Record on failure; -1 stands for no error.
+    ''' Values returned by Record on failure; -1 stands for no error, and none is 0, which Record
+    ''' returns once recording has started.
     ''' </summary>
     Public Enum InternalError
 
-        errCouldNotOpenFile = 0
+        errCouldNotOpenFile = 12
         errWaveChunckFailed = 1
         errCouldNotCreateFormat = 2
         errFailedToAddFormatInformation = 3
@@ -621,9 +622,10 @@ Public Class WaveIn
         ' mono 8-bit gives 1.
         m_waveFrmt.nBlockAlign = (m_waveFrmt.nChannels * m_waveFrmt.wBitsPerSample) / 8
         m_waveFrmt.nAvgBytesPerSec = m_waveFrmt.nSamplesPerSec * m_waveFrmt.nBlockAlign
-        ' Each buffer holds 1/20 s of audio. At 44100 Hz stereo 16-bit that is 44100 * 4 = 176400
-        ' bytes per second, so each buffer is 8820 bytes and the 20 buffers queue one second.
-        m_nBufferRecordingSize = m_waveFrmt.nAvgBytesPerSec / 20
+        ' Each buffer holds 1/20 s of audio in whole sample frames. At 44100 Hz stereo 16-bit that
+        ' is 2205 frames of 4 bytes, so each buffer is 8820 bytes and the 20 buffers queue one
+        ' second.
+        m_nBufferRecordingSize = (m_waveFrmt.nSamplesPerSec \ 20) * m_waveFrmt.nBlockAlign
 
 
         ' The device is opened and all buffers are queued before the file is created. Recording

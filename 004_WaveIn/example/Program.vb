@@ -4,7 +4,11 @@ Module Program
     Sub Main(ByVal Args() As String)
         Dim Recorder As New WaveIn.WaveIn
         Console.WriteLine("Recording devices: " & String.Join(", ", Recorder.RecordingDevices))
-        Recorder.Record(Args(0), WaveIn.WaveIn.SampleRate.SampleRate22050Bps, WaveIn.WaveIn.RecordingType.Mono, WaveIn.WaveIn.BitResolutionType.SixteenBit)
+        Dim Result As Integer = Recorder.Record(Args(0), WaveIn.WaveIn.SampleRate.SampleRate22050Bps, WaveIn.WaveIn.RecordingType.Mono, WaveIn.WaveIn.BitResolutionType.SixteenBit)
+        If Result <> 0 Then
+            Console.WriteLine("Recording did not start: error " & Result)
+            Return
+        End If
         Threading.Thread.Sleep(1000)
         Recorder.AddMarker("Chorus")
         Threading.Thread.Sleep(2000)

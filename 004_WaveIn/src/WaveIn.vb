@@ -398,12 +398,12 @@ Public Class WaveIn
     End Enum
 
     ''' <summary>
-    ''' Values start at 0, so -1 can serve as "no error" in m_nInternalError. Record returns these
-    ''' values as its error code.
+    ''' No value is 0, which Record returns once recording has started, or -1, which serves as
+    ''' "no error" in m_nInternalError. Record returns these values as its error code.
     ''' </summary>
     Public Enum InternalError
-        errCouldNotOpenFile
-        errWaveChunckFailed
+        errCouldNotOpenFile = 12
+        errWaveChunckFailed = 1
         errCouldNotCreateFormat
         errFailedToAddFormatInformation
         errFailedToAscendOutOfFormatChunck
@@ -544,10 +544,9 @@ Public Class WaveIn
         m_waveFrmt.nBlockAlign = ((m_waveFrmt.nChannels * m_waveFrmt.wBitsPerSample) / 8)
         ' For example, 44100 * 4 = 176400 bytes per second.
         m_waveFrmt.nAvgBytesPerSec = m_waveFrmt.nSamplesPerSec * m_waveFrmt.nBlockAlign
-        ' Each buffer holds 1/20 s. 176400 / 20 = 8820 bytes, so 20 buffers queue one second of
-        ' audio. "/" is floating division, so a fractional result is rounded when it is stored in
-        ' the Int32.
-        m_nBufferRecordingSize = m_waveFrmt.nAvgBytesPerSec / 20
+        ' Each buffer holds 1/20 s in whole sample frames: 44100 \ 20 = 2205 frames of 4 bytes is
+        ' 8820 bytes, so 20 buffers queue one second of audio.
+        m_nBufferRecordingSize = (m_waveFrmt.nSamplesPerSec \ 20) * m_waveFrmt.nBlockAlign
 
         ' The device is opened and its buffers queued before the file exists. Nothing is captured
         ' until waveInStart.

@@ -36,7 +36,10 @@ Public Class RecordingTests
         Dim Recorder As New Global.WaveIn.WaveIn
         Dim Buffers As Integer
         AddHandler Recorder.AddWaveBuffer16, Sub(Samples) Buffers += 1
-        Assert.Equal({"Stand-in input (WAV file)"}, Recorder.RecordingDevices)
+        ' A file that can't be opened is an error, never the 0 of a started recording.
+        Dim Failed As Integer = Recorder.Record(IO.Path.Combine(Recorded, "x.wav"), Global.WaveIn.WaveIn.SampleRate.SampleRate8000Bps, Global.WaveIn.WaveIn.RecordingType.Mono, Global.WaveIn.WaveIn.BitResolutionType.SixteenBit)
+        Assert.Equal(CInt(Global.WaveIn.WaveIn.InternalError.errCouldNotOpenFile), Failed)
+        Assert.NotEqual(0, Failed)
         Assert.Equal(0, Recorder.Record(Recorded, Global.WaveIn.WaveIn.SampleRate.SampleRate8000Bps, Global.WaveIn.WaveIn.RecordingType.Mono, Global.WaveIn.WaveIn.BitResolutionType.SixteenBit))
         Assert.Equal(1, Recorder.Record(Recorded, Global.WaveIn.WaveIn.SampleRate.SampleRate8000Bps, Global.WaveIn.WaveIn.RecordingType.Mono, Global.WaveIn.WaveIn.BitResolutionType.SixteenBit))
         Threading.Thread.Sleep(600)
@@ -73,6 +76,49 @@ Public Class RecordingTests
         Assert.Equal(10, BitConverter.ToInt32(List, 8))
         Assert.Equal(1, BitConverter.ToInt32(List, 12))
         Assert.Equal("Verse" & vbNullChar, Text.Encoding.ASCII.GetString(List, 16, 6))
+    End Sub
+
+    <Fact>
+    Public Sub MainWindowRecordsTheInputInWholeSampleFrames()
+        Dim F As frmLyrical = MainWindow.Open()
+        F.lblClip.BackColor = Color.White
+        ' A second of a quiet 16-bit mono sine at 22050 Hz, whose 1/20 s is 2205 bytes.
+        Dim Heard As String = IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString & ".wav")
+        Dim Samples(22049) As Short
+        Using W As New IO.BinaryWriter(IO.File.Create(Heard))
+            W.Write("RIFF".ToCharArray) : W.Write(36 + 44100) : W.Write("WAVEfmt ".ToCharArray)
+            W.Write(16) : W.Write(CShort(1)) : W.Write(CShort(1)) : W.Write(22050) : W.Write(44100)
+            W.Write(CShort(2)) : W.Write(CShort(16)) : W.Write("data".ToCharArray) : W.Write(44100)
+            For I As Integer = 0 To 22049
+                Samples(I) = CShort(3000 * Math.Sin(I / 10))
+                W.Write(Samples(I))
+            Next
+        End Using
+        Environment.SetEnvironmentVariable("LYRICAL_WAVE_INPUT", Heard)
+        F.cboSampleRate.SelectedItem = "22050"
+        F.cboBits.SelectedItem = "16"
+        F.optMono.Checked = True
+        Using Answer As New DialogAnswerer(DialogResult.Yes)
+            F.btnStartRecording.PerformClick()
+        End Using
+        Threading.Thread.Sleep(600)
+        Dim Clip As Color = F.lblClip.BackColor
+        F.btnStopRecording.PerformClick()
+        Environment.SetEnvironmentVariable("LYRICAL_WAVE_INPUT", Nothing)
+        ' The quiet voice never clips.
+        Assert.Equal(Color.White.ToArgb, Clip.ToArgb)
+
+        Dim C As Dictionary(Of String, Byte()) = Chunks(IO.Path.Combine(Application.StartupPath, "tmpWAV.wav"))
+        Assert.Equal(22050, BitConverter.ToInt32(C("fmt "), 4))
+        Assert.Equal(1, BitConverter.ToInt16(C("fmt "), 2))
+        Assert.Equal(16, BitConverter.ToInt16(C("fmt "), 14))
+        ' Buffers of 1102 whole frames, each sample as the input had it.
+        Dim Data() As Byte = C("data")
+        Assert.Equal(0, Data.Length Mod 2204)
+        Assert.InRange(Data.Length, 2204 * 6, 44100)
+        For I As Integer = 0 To Data.Length \ 2 - 1
+            Assert.Equal(Samples(I), BitConverter.ToInt16(Data, I * 2))
+        Next
     End Sub
 
     Private Shared Function Level(ByVal F As frmLyrical) As Color
