@@ -12,7 +12,7 @@ cd "$bin"
 grep -q SITE CCLI.ini 2>/dev/null || printf '"SITE\022http://127.0.0.1:8085"\r\n' >> CCLI.ini
 export MONO_IOMAP=all http_proxy=http://127.0.0.1:8086/ no_proxy=127.0.0.1,localhost PATH="$bin:$PATH"
 if [ -z "$DISPLAY" ]; then
-    xvfb-run -a -s "-screen 0 1280x1024x24" mono Lyrical.exe "$@"
+    xvfb-run -a -s "-screen 0 1600x1200x24" mono Lyrical.exe "$@"
 else
     mono Lyrical.exe "$@"
 fi

@@ -24,7 +24,6 @@
 #define WAVERR_STILLPLAYING 33
 #define WAVERR_UNPREPARED 34
 #define WAVE_MAPPER (-1)
-#define WAVE_FORMAT_QUERY 0x1
 #define CALLBACK_TYPEMASK 0x70000
 #define CALLBACK_FUNCTION 0x30000
 #define WIM_DATA 960
@@ -34,7 +33,6 @@
 #define MMIO_TOUPPER 0x10
 #define MMIO_CREATERIFF 0x20
 #define MMIO_CREATELIST 0x40
-#define MMIO_CREATE 0x1000
 #define MMIO_DIRTY 0x10000000
 #define MAX_QUEUE 256
 
@@ -238,8 +236,6 @@ int32_t waveInOpen(DEVICE **handle, int32_t id, WAVEFORMATEX *format, WAVEINPROC
         format->nBlockAlign != format->nChannels * format->wBitsPerSample / 8 ||
         format->nAvgBytesPerSec != format->nSamplesPerSec * format->nBlockAlign)
         return WAVERR_BADFORMAT;
-    if (flags & WAVE_FORMAT_QUERY)
-        return MMSYSERR_NOERROR;
     if ((flags & CALLBACK_TYPEMASK) != CALLBACK_FUNCTION || callback == NULL)
         return MMSYSERR_INVALFLAG;
     dev = calloc(1, sizeof(DEVICE));
@@ -394,10 +390,8 @@ FILE *mmioOpenA(const char *name, void *info, int32_t flags)
     if (name == NULL)
         return NULL;
     path = local_path(name);
-    if (flags & MMIO_CREATE)
-        f = fopen(path, (flags & 0x3) ? "w+b" : "wb");
-    else
-        f = fopen(path, (flags & 0x3) ? "r+b" : "rb");
+    /* The program only creates files to write. */
+    f = fopen(path, "w+b");
     free(path);
     return f;
 }

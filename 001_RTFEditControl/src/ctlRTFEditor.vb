@@ -188,7 +188,6 @@ Public Class ctlRTFEditor
 
         End Select
 
-
     End Sub
 
     ''' <summary>

@@ -21,7 +21,8 @@ Public Class LameShell
     Private Context As Threading.SynchronizationContext
 
     Public Function Start() As Boolean
-        Context = If(Threading.SynchronizationContext.Current, New Threading.SynchronizationContext)
+        Context = Threading.SynchronizationContext.Current
+        If Context Is Nothing Then Context = New Threading.SynchronizationContext
         Dim Info As New ProcessStartInfo(IO.Path.Combine(Application.StartupPath, "lame.exe"), Options & " """ & InFile & """ """ & OutFile & """")
         Info.UseShellExecute = False
         Info.CreateNoWindow = True
@@ -49,8 +50,10 @@ Public Class LameShell
             If C = 13 OrElse C = 10 Then
                 Dim M As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(Line.ToString, "^\s*(\d+)/(\d+)")
                 If M.Success Then
-                    Dim LP As New LameProgress With {.FrameCurrent = CInt(M.Groups(1).Value), .FrameMax = CInt(M.Groups(2).Value)}
-                    Context.Post(Sub() RaiseEvent Progress(LP), Nothing)
+                    Dim LP As LameProgress
+                    LP.FrameCurrent = CInt(M.Groups(1).Value)
+                    LP.FrameMax = CInt(M.Groups(2).Value)
+                    Context.Post(AddressOf RaiseProgress, LP)
                 End If
                 Line.Length = 0
             Else
@@ -59,6 +62,15 @@ Public Class LameShell
             C = P.StandardError.Read()
         Loop
         P.WaitForExit()
-        Context.Post(Sub() RaiseEvent Done(), Nothing)
+        Context.Post(AddressOf RaiseDone, Nothing)
+    End Sub
+
+    Private Sub RaiseProgress(ByVal State As Object)
+        Dim LP As LameProgress = CType(State, LameProgress)
+        RaiseEvent Progress(LP)
+    End Sub
+
+    Private Sub RaiseDone(ByVal State As Object)
+        RaiseEvent Done()
     End Sub
 End Class

@@ -72,7 +72,10 @@ Public Class clsSQLRecordset
         Get
             Dim L As New List(Of Column)
             For Each C As DataColumn In _Table.Columns
-                L.Add(New Column With {.Name = C.ColumnName, .Length = C.MaxLength})
+                Dim Col As New Column
+                Col.Name = C.ColumnName
+                Col.Length = C.MaxLength
+                L.Add(Col)
             Next
             Return L
         End Get

@@ -24,7 +24,7 @@ Public Class frmCCLI
     ''' </summary>
     Dim cookies As New CookieContainer
     ' The song service's address comes from the CCLI settings.
-    Dim Site As String = GetSettingValue("CCLI", "SITE", "https://www.ccli.com", ChrW(18))
+    Dim CCLISite As String = GetSettingValue("CCLI", "SITE", "https://www.ccli.com", ChrW(18))
 
 #End Region
 
@@ -68,7 +68,7 @@ Public Class frmCCLI
         'from the UI, and returns the page that
         'most commonly results after a successful login.
         Dim LoginURL As String
-        LoginURL = Site & "/CCLI_Services/Accounts/login.cfm"
+        LoginURL = CCLISite & "/CCLI_Services/Accounts/login.cfm"
 
         Dim UID As String = txtUserID.Text
         Dim Pwd As String = txtPwd.Text
@@ -113,7 +113,7 @@ Public Class frmCCLI
         'This is set up where the Request.querystring
         'could include multiple pages
         Dim ActionURL As String
-        ActionURL = Site & "/CCLI_Services/SongSelect/SearchResults.cfm"
+        ActionURL = CCLISite & "/CCLI_Services/SongSelect/SearchResults.cfm"
         Dim SearchText As String = txtSearch.Text.Trim()
         postData = "search_words=" & HttpUtility.HtmlEncode(SearchText)
         ' Page 1 starts a new result set. Later pages send a navigation request, e.g. page 3 adds
@@ -270,7 +270,7 @@ Public Class frmCCLI
 
     End Sub
     Public Function LoadLyrics(ByVal ID As String) As String
-        Dim url As String = Site & "/ccli_services/SongSelect/dsp_SongDetail.cfm?song_id=" + ID
+        Dim url As String = CCLISite & "/ccli_services/SongSelect/dsp_SongDetail.cfm?song_id=" + ID
 
         Dim req As HttpWebRequest
         req = DirectCast(WebRequest.Create(url), HttpWebRequest)

@@ -42,7 +42,7 @@ Public Class frmReg
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        Dim Key As String = txtKey.Text.Trim
+        Dim Key As String = txtKey.Text
         If Key <> RegKeyVal(GUIDKey(GuidVal)) Then
             XBOX("INVALID KEY", MsgBoxStyle.OkOnly, "NOT REGISTERED")
             Exit Sub

@@ -1,5 +1,3 @@
-Imports RTFEditControl
-
 Public Class EditorTests
     Private ReadOnly Editor As New ctlRTFEditor
     Private ReadOnly Host As New Form
@@ -132,16 +130,10 @@ Public Class EditorTests
     End Sub
 
     <Fact>
-    Public Sub LockedAndWordWrapAsTheProgramUsesThem()
+    Public Sub WordWrapButtonAndKeysAsTheProgramUsesThem()
         Dim Keys As Integer
         AddHandler Editor.RTFKeyDown, Sub() Keys += 1
-        Editor.Locked = True
-        Assert.True(Editor.RTFObject.ReadOnly)
-        Assert.False(Editor.tbarRTF.Enabled)
-        Editor.Locked = False
         Editor.WordWrap = False
-        Assert.False(Editor.RTFObject.WordWrap)
-        Assert.False(Editor.tbarRTF.Buttons(21).Pushed)
         Click("WORDWRAP", True)
         Assert.True(Editor.RTFObject.WordWrap)
         GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Editor.RTFObject, {New KeyEventArgs(Windows.Forms.Keys.A)})

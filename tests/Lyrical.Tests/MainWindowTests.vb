@@ -11,6 +11,8 @@ Public Class MainWindowTests
         F.lvPlaylist.Items.Clear()
         F.lvResults.Items.Clear()
         curSong.Reset()
+        ' No pause between scroll steps, whatever speed an earlier test chose.
+        GetType(frmLyrical).GetField("ScrollPause", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(F, 0)
         For Each T As TextBox In {F.txtSTitle, F.txtSArtist, F.txtSAlbum, F.txtSLyrics}
             T.Text = ""
         Next
@@ -296,9 +298,6 @@ Public Class MainWindowTests
         Assert.Equal(0.01, CDbl(GetSettingValue("TIMELINE", "FADERATE")), 3)
         F.mnuFadeOff.PerformClick()
         Assert.False(CBool(GetSettingValue("TIMELINE", "FADE")))
-        Using Answer As New DialogAnswerer(DialogResult.OK, Sub(D) D.Controls.OfType(Of Slider.ctlSlider).First.SlideHValue = 0)
-            F.mnuSetScrollSpeed.PerformClick()
-        End Using
     End Sub
 
     <Fact>

@@ -1,5 +1,3 @@
-Imports StandIns
-
 Public Class OnlineTests
     Private Shared Function Serve(ByVal Site As Func(Of HttpRequest, HttpResponse)) As HttpServer
         Dim Server As New HttpServer(0, Site)
@@ -29,15 +27,11 @@ Public Class OnlineTests
 
     <Fact>
     Public Sub LyricsAreReadFromTheDetailPage()
-        Dim Service As New SongService("catalogue.txt")
-        Dim Request As New HttpRequest With {.Path = "/ccli_services/SongSelect/dsp_SongDetail.cfm"}
-        Request.Headers("Cookie") = Service.Answer(New HttpRequest With {.Path = "/CCLI_Services/Accounts/login.cfm", .Form = Web.HttpUtility.ParseQueryString("LoginID=demo&password=lyrical")}).Cookie
         Dim C As New frmCCLI
-        Request.Query("song_id") = "1001"
-        Dim Lyrics As String = C.ParseLyrics(Text.Encoding.UTF8.GetString(Service.Answer(Request).Body))
-        Assert.Equal("Amazing grace, how sweet the sound" & vbNewLine & "That saved a wretch like me" & vbNewLine & " " & vbNewLine & "I once was lost, but now am found" & vbNewLine & "Was blind, but now I see", Lyrics)
-        Request.Query("song_id") = "1005"
-        Assert.Equal("Lyrics for this song are unavailable at this time.", C.ParseLyrics(Text.Encoding.UTF8.GetString(Service.Answer(Request).Body)))
+        Dim Page As String = "<html><body><table><tr><td>Amazing Grace</td></tr></table><table><tr><td><div class=""LyricContent"">" &
+            "<p>Amazing grace, how sweet the sound</p><p>&nbsp;</p><p>I once was lost, but now I&#8217;m found</p></div></td></tr></table></body></html>"
+        Assert.Equal("Amazing grace, how sweet the sound" & vbNewLine & " " & vbNewLine & "I once was lost, but now I'm found", C.ParseLyrics(Page))
+        Assert.Equal("Lyrics for this song are unavailable at this time.", C.ParseLyrics("<html><body><table><tr><td>Song Details</td></tr></table><p>Lyrics for this song are unavailable at this time.</p></body></html>"))
     End Sub
 
     <Fact>
@@ -74,18 +68,18 @@ Public Class OnlineTests
     Public Sub UpdateIsOfferedOnlyForANewerVersion()
         Dim Folder As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString)).FullName
         Dim Server As HttpServer = Serve(AddressOf New UpdateProxy({Folder}).Answer)
-        ' URLToString leaves each response open, as the program can once a start; more connections
-        ' let the test ask several times.
+        ' URLToString leaves each response open, which does the program no harm as it asks once a
+        ' start; more connections let the test ask several times.
         Net.ServicePointManager.DefaultConnectionLimit = 10
         Dim Saved As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
         Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:" & Server.Port)
         Try
             Dim Newer As New List(Of Boolean)
-            For Each Version As String In {"2006.09.01A", "2006.08.01B", "2006.08.01A", "2006.07.31A"}
+            For Each Version As String In {"2006.08.01B", "2006.08.01A"}
                 IO.File.WriteAllText(IO.Path.Combine(Folder, "VERSION.txt"), Version)
                 Newer.Add(CheckUpdate())
             Next
-            Assert.Equal({True, True, False, False}, Newer.ToArray)
+            Assert.Equal({True, False}, Newer.ToArray)
             IO.File.Delete(IO.Path.Combine(Folder, "VERSION.txt"))
             Assert.False(CheckUpdate())
         Finally

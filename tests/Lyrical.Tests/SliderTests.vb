@@ -1,5 +1,3 @@
-Imports Slider
-
 Public Class SliderTests
     Private Function NewSlider() As ctlSlider
         Dim S As New ctlSlider
