@@ -48,11 +48,11 @@ typedef struct {
 } WAVEHDR;
 
 typedef struct {
-    int32_t wMid, wPid;
-    int64_t vDriverVersion;
+    int16_t wMid, wPid;
+    int32_t vDriverVersion;
     char szPname[32];
-    int64_t dwFormats;
-    int32_t wChannels, wReserved1;
+    int32_t dwFormats;
+    int16_t wChannels, wReserved1;
 } WAVEINCAPS;
 
 typedef struct {
@@ -266,7 +266,7 @@ int32_t waveInPrepareHeader(DEVICE *dev, WAVEHDR *hdr, int32_t size)
     return MMSYSERR_NOERROR;
 }
 
-int32_t waveInUnprepareHeader(DEVICE *dev, WAVEHDR hdr, int32_t size)
+int32_t waveInUnprepareHeader(DEVICE *dev, WAVEHDR *hdr, int32_t size)
 {
     return dev == NULL ? MMSYSERR_INVALHANDLE : MMSYSERR_NOERROR;
 }

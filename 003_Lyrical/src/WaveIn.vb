@@ -291,13 +291,13 @@ Public Class WaveIn
     '           -Reserved; must be zero
     '---------------------------------------------------------------------------------------------------
     Private Structure WAVEINCAPS
-        Public wMid As Int32
-        Public wPid As Int32
-        Public vDriverVersion As Int64
+        Public wMid As Int16
+        Public wPid As Int16
+        Public vDriverVersion As Int32
         <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=32)> Public szPname As String
-        Public dwFormats As Int64
-        Public wChannels As Int32
-        Public wReserved1 As Int32
+        Public dwFormats As Int32
+        Public wChannels As Int16
+        Public wReserved1 As Int16
     End Structure
 
     Private Structure MMTIME
@@ -457,7 +457,7 @@ Public Class WaveIn
     Private Declare Function waveInOpen Lib "winmm.dll" Alias "waveInOpen" (ByRef hWaveIn As IntPtr, ByVal uDeviceID As Int32, ByRef lpFormat As WAVEFORMATEX, ByVal dwCallback As waveInProc, ByVal dwInstance As Int32, ByVal dwFlags As Int32) As Int32
     Private Declare Function waveInClose Lib "winmm.dll" Alias "waveInClose" (ByVal hwi As IntPtr) As Int64
     Private Declare Function waveInPrepareHeader Lib "winmm.dll" Alias "waveInPrepareHeader" (ByVal hwi As IntPtr, ByRef pwh As WAVEHDR, ByVal cbwh As Int32) As Int32
-    Private Declare Function waveInUnprepareHeader Lib "winmm.dll" Alias "waveInUnprepareHeader" (ByVal hwi As IntPtr, ByVal pwh As WAVEHDR, ByVal cbwh As Int32) As Int32
+    Private Declare Function waveInUnprepareHeader Lib "winmm.dll" Alias "waveInUnprepareHeader" (ByVal hwi As IntPtr, ByRef pwh As WAVEHDR, ByVal cbwh As Int32) As Int32
     Private Declare Function waveInAddBuffer Lib "winmm.dll" Alias "waveInAddBuffer" (ByVal hwi As IntPtr, ByRef pwh As WAVEHDR, ByVal cbwh As Int32) As Int32
     Private Declare Function waveInStart Lib "winmm.dll" Alias "waveInStart" (ByVal hwi As IntPtr) As Int32
     Private Declare Function waveInStop Lib "winmm.dll" Alias "waveInStop" (ByVal hwi As IntPtr) As Int32
@@ -483,6 +483,8 @@ Public Class WaveIn
 
     Private m_nBufferRecordingSize As Int32
     Private m_waveHeaders(BUFFERS) As WAVEHDR
+    ' Pinned while the device holds the headers' addresses, from their preparing to their release.
+    Private m_hHeaders As GCHandle
 
     Private m_mmInfoRecord As MMIOINFO
     Private m_pWaveIn As IntPtr
@@ -601,6 +603,7 @@ Public Class WaveIn
 
         Dim lReturn As Int32
         Dim mmr As Int32
+        Dim nIndex As Int32
 
         ' A second call while recording returns 1 and leaves the running recording untouched.
         If (m_fRecording) Then
@@ -640,6 +643,14 @@ Public Class WaveIn
         OpenFile(sFile)
 
         If (m_nInternalError <> -1) Then
+            ' The device opened above is given back with its buffers.
+            waveInReset(m_pWaveIn)
+            For nIndex = 0 To BUFFERS
+                waveInUnprepareHeader(m_pWaveIn, m_waveHeaders(nIndex), Len(m_waveHeaders(nIndex)))
+                Marshal.FreeHGlobal(New IntPtr(m_waveHeaders(nIndex).lpData))
+            Next
+            m_hHeaders.Free()
+            waveInClose(m_pWaveIn)
             lReturn = m_nInternalError
             GoTo Exit_Function
         End If
@@ -647,8 +658,11 @@ Public Class WaveIn
         mmr = waveInStart(m_pWaveIn)
 
         ' Any non-zero result is reported as MMSYSERR_INVALPARAM, which is 11, the same number as
-        ' InternalError.errCouldNotStartRecording.
+        ' InternalError.errCouldNotStartRecording. StopRecording gives back the device and its
+        ' buffers and closes the file.
         If (mmr) Then
+            m_fRecording = True
+            StopRecording()
             lReturn = MMSYSERR_INVALPARAM
             GoTo Exit_Function
         End If
@@ -695,6 +709,7 @@ Exit_Function:
             waveInUnprepareHeader(m_pWaveIn, m_waveHeaders(nIndex), Len(m_waveHeaders(nIndex)))
             Marshal.FreeHGlobal(ptr)
         Next
+        m_hHeaders.Free()
 
         ' The device is closed before CloseFile, so the chunk sizes are fixed up only after no
         ' more data can arrive.
@@ -770,7 +785,8 @@ Exit_Function:
         Next
 
         ' All headers are prepared before any is queued, because waveInAddBuffer only accepts a
-        ' prepared header.
+        ' prepared header. The device keeps each header's address, so the array may not move.
+        m_hHeaders = GCHandle.Alloc(m_waveHeaders, GCHandleType.Pinned)
         For nIndex = 0 To BUFFERS
 
             mmr = waveInPrepareHeader(m_pWaveIn, m_waveHeaders(nIndex), Len(m_waveHeaders(nIndex)))
@@ -796,8 +812,8 @@ Exit_Function:
         ' The same arrays are reused for every buffer. Listeners receive the same array each time
         ' and its contents are overwritten by the next buffer, so a listener that keeps data must
         ' copy it.
-        ReDim WaveData8(m_nBufferRecordingSize)
-        ReDim WaveData16(m_nBufferRecordingSize)
+        ReDim WaveData8(m_nBufferRecordingSize - 1)
+        ReDim WaveData16(m_nBufferRecordingSize \ 2 - 1)
 
 Exit_Sub:
 
@@ -896,7 +912,7 @@ Exit_Sub:
         End If
 
         'Set up temp memory for details
-        ptrHeader = Marshal.AllocHGlobal(Len(m_waveFrmt))
+        ptrHeader = Marshal.AllocHGlobal(Marshal.SizeOf(m_waveFrmt))
         Marshal.StructureToPtr(m_waveFrmt, ptrHeader, True)
 
         'Write the details of header to chunk
@@ -962,6 +978,7 @@ Exit_Sub:
             mmioClose(m_pMMIOHandle, 0)
             m_nInternalError = InternalError.errFailedToAscendOutOfDataChunck
             Debug.WriteLine("Did Close Data Chunck")
+            Exit Sub
         End If
 
 
@@ -1044,6 +1061,7 @@ Exit_Sub:
                     mmr = mmioWrite(m_pMMIOHandle, hLabel, Len(stCueDts.CueLabeled.Label))
 
                 End If
+                Marshal.FreeHGlobal(hLabel)
 
             Next
 
@@ -1059,6 +1077,7 @@ Exit_Sub:
         If (mmr) Then
             mmioClose(m_pMMIOHandle, 0)
             m_nInternalError = InternalError.errFailedToAscendOutOfRiffChunck
+            Exit Sub
         End If
 
         mmioClose(m_pMMIOHandle, 0)

@@ -417,7 +417,7 @@ Partial Public Class frmLyrical
 
         Dim XC As Single
 
-        XC = IMG.Width / (Points / 2)
+        XC = IMG.Width / Points
         Dim YC As Single
 
         YC = IMG.Height / 65536

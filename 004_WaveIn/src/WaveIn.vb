@@ -50,7 +50,7 @@ Public Class WaveIn
     Private Declare Function waveInOpen Lib "winmm.dll" Alias "waveInOpen" (ByRef hWaveIn As IntPtr, ByVal uDeviceID As Integer, ByRef lpFormat As WAVEFORMATEX, ByVal dwCallback As waveInProc, ByVal dwInstance As Integer, ByVal dwFlags As Integer) As Integer
     Private Declare Function waveInClose Lib "winmm.dll" Alias "waveInClose" (ByVal hwi As IntPtr) As Long
     Private Declare Function waveInPrepareHeader Lib "winmm.dll" Alias "waveInPrepareHeader" (ByVal hwi As IntPtr, ByRef pwh As WAVEHDR, ByVal cbwh As Integer) As Integer
-    Private Declare Function waveInUnprepareHeader Lib "winmm.dll" Alias "waveInUnprepareHeader" (ByVal hwi As IntPtr, ByVal pwh As WAVEHDR, ByVal cbwh As Integer) As Integer
+    Private Declare Function waveInUnprepareHeader Lib "winmm.dll" Alias "waveInUnprepareHeader" (ByVal hwi As IntPtr, ByRef pwh As WAVEHDR, ByVal cbwh As Integer) As Integer
     Private Declare Function waveInAddBuffer Lib "winmm.dll" Alias "waveInAddBuffer" (ByVal hwi As IntPtr, ByRef pwh As WAVEHDR, ByVal cbwh As Integer) As Integer
     Private Declare Function waveInStart Lib "winmm.dll" Alias "waveInStart" (ByVal hwi As IntPtr) As Integer
     Private Declare Function waveInStop Lib "winmm.dll" Alias "waveInStop" (ByVal hwi As IntPtr) As Integer
@@ -291,13 +291,13 @@ Public Class WaveIn
 
 #Region "WAVEINCAPS"
     Private Structure WAVEINCAPS
-        Public wMid As Int32
-        Public wPid As Int32
-        Public vDriverVersion As Int64
+        Public wMid As Int16
+        Public wPid As Int16
+        Public vDriverVersion As Int32
         <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=MAXPNAMELEN)> Public szPname As String
-        Public dwFormats As Int64
-        Public wChannels As Int32
-        Public wReserved1 As Int32
+        Public dwFormats As Int32
+        Public wChannels As Int16
+        Public wReserved1 As Int16
     End Structure
 #End Region
 
@@ -442,6 +442,8 @@ Public Class WaveIn
     Private m_waveFrmt As WAVEFORMATEX
     Private m_nBufferRecordingSize As Int32
     Private m_waveHeaders(19) As WAVEHDR
+    ' Pinned while the device holds the headers' addresses, from their preparing to their release.
+    Private m_hHeaders As GCHandle
 
     Private m_mmInfoRecord As MMIOINFO
 
@@ -553,10 +555,25 @@ Public Class WaveIn
         OpenWaveRecordingDevice()
         If m_nInternalError <> -1 Then Return m_nInternalError
         OpenFile(sFile)
-        If m_nInternalError <> -1 Then Return m_nInternalError
+        If m_nInternalError <> -1 Then
+            ' The device opened above is given back with its buffers.
+            waveInReset(m_pWaveIn)
+            For I As Integer = 0 To BUFFERS
+                waveInUnprepareHeader(m_pWaveIn, m_waveHeaders(I), Len(m_waveHeaders(I)))
+                Marshal.FreeHGlobal(New IntPtr(m_waveHeaders(I).lpData))
+            Next
+            m_hHeaders.Free()
+            waveInClose(m_pWaveIn)
+            Return m_nInternalError
+        End If
         Dim nResult As Integer = waveInStart(m_pWaveIn)
         ' Any start failure is reported as MMSYSERR_INVALPARAM, not the code waveInStart returned.
-        If nResult <> MMSYSERR_NOERROR Then Return MMSYSERR_INVALPARAM
+        ' StopRecording gives back the device and its buffers and closes the file.
+        If nResult <> MMSYSERR_NOERROR Then
+            m_fRecording = True
+            StopRecording()
+            Return MMSYSERR_INVALPARAM
+        End If
         ' The flag is set only after a successful start, and the callback ignores everything while
         ' it is False. Falling off the end of the function returns 0, which equals
         ' MMSYSERR_NOERROR.
@@ -590,6 +607,7 @@ Public Class WaveIn
             waveInUnprepareHeader(m_pWaveIn, m_waveHeaders(I), Len(m_waveHeaders(I)))
             Marshal.FreeHGlobal(tmpPtr)
         Next
+        m_hHeaders.Free()
         ' The device is closed before the file is finalized, so no further data can reach the data
         ' chunk once its size is fixed.
         waveInClose(m_pWaveIn)
@@ -649,7 +667,9 @@ Public Class WaveIn
             m_waveHeaders(I).lpData = Marshal.AllocHGlobal(m_nBufferRecordingSize).ToInt64
         Next
         ' Every header is prepared before any is queued. A failure stops at the first bad header
-        ' and leaves the others as they are.
+        ' and leaves the others as they are. The device keeps each header's address, so the array
+        ' may not move.
+        m_hHeaders = GCHandle.Alloc(m_waveHeaders, GCHandleType.Pinned)
         For I = 0 To BUFFERS
             nResult = waveInPrepareHeader(m_pWaveIn, m_waveHeaders(I), Len(m_waveHeaders(I)))
             If nResult <> MMSYSERR_NOERROR Then
@@ -666,11 +686,10 @@ Public Class WaveIn
                 Exit Sub
             End If
         Next
-        ' ReDim takes an upper bound, so each array has m_nBufferRecordingSize + 1 elements. For
-        ' an 8820-byte buffer, WaveData16 has 8821 elements, of which the callback fills the first
-        ' 4410.
-        ReDim WaveData8(m_nBufferRecordingSize)
-        ReDim WaveData16(m_nBufferRecordingSize)
+        ' ReDim takes an upper bound, so each array holds exactly one buffer. For an 8820-byte
+        ' buffer, WaveData16 has 4410 elements.
+        ReDim WaveData8(m_nBufferRecordingSize - 1)
+        ReDim WaveData16(m_nBufferRecordingSize \ 2 - 1)
     End Sub
 
     Private WaveData8() As Byte
@@ -748,7 +767,7 @@ Public Class WaveIn
             Exit Sub
         End If
         Dim pwfx As IntPtr
-        pwfx = Marshal.AllocHGlobal(Len(m_waveFrmt))
+        pwfx = Marshal.AllocHGlobal(Marshal.SizeOf(m_waveFrmt))
         Marshal.StructureToPtr(m_waveFrmt, pwfx, True)
         nResult = mmioWrite(m_pMMIOHandle, pwfx, Len(m_waveFrmt))
         Marshal.FreeHGlobal(pwfx)
@@ -789,6 +808,7 @@ Public Class WaveIn
         If nResult <> MMSYSERR_NOERROR Then
             mmioClose(m_pMMIOHandle, 0)
             m_nInternalError = InternalError.errFailedToAscendOutOfDataChunck
+            Exit Sub
         End If
 
         ' The cue and adtl chunks are written only when at least one marker exists.
@@ -866,11 +886,13 @@ Public Class WaveIn
                     Dim TagName As IntPtr
                     TagName = Marshal.StringToHGlobalAnsi(tmpCueInfo.CueLabeled.Label)
                     nResult = mmioWrite(m_pMMIOHandle, TagName, Len(tmpCueInfo.CueLabeled.Label))
+                    Marshal.FreeHGlobal(TagName)
                 Else
                     tmpCueInfo.CueLabeled.Label = tmpCueInfo.CueLabeled.Label & Chr(0) & Chr(0)
                     Dim TagName As IntPtr
                     TagName = Marshal.StringToHGlobalAnsi(tmpCueInfo.CueLabeled.Label)
                     nResult = mmioWrite(m_pMMIOHandle, TagName, Len(tmpCueInfo.CueLabeled.Label))
+                    Marshal.FreeHGlobal(TagName)
                 End If
             Next
             ' Ascending out of the LIST fixes its size after all labl chunks are written.
@@ -882,6 +904,7 @@ Public Class WaveIn
         If nResult <> MMSYSERR_NOERROR Then
             mmioClose(m_pMMIOHandle, 0)
             m_nInternalError = InternalError.errFailedToAscendOutOfRiffChunck
+            Exit Sub
         End If
 
         mmioClose(m_pMMIOHandle, 0)

@@ -34,8 +34,12 @@ Public Class RecordingTests
         Environment.SetEnvironmentVariable("LYRICAL_WAVE_INPUT", Heard)
         Dim Recorded As String = IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString & ".wav")
         Dim Recorder As New Global.WaveIn.WaveIn
-        Dim Buffers As Integer
-        AddHandler Recorder.AddWaveBuffer16, Sub(Samples) Buffers += 1
+        Assert.Equal({"Stand-in input (WAV file)"}, Recorder.RecordingDevices)
+        Dim Buffers, Length As Integer
+        AddHandler Recorder.AddWaveBuffer16, Sub(Samples)
+                                                 Buffers += 1
+                                                 Length = Samples.Length
+                                             End Sub
         ' A file that can't be opened is an error, never the 0 of a started recording.
         Dim Failed As Integer = Recorder.Record(IO.Path.Combine(Recorded, "x.wav"), Global.WaveIn.WaveIn.SampleRate.SampleRate8000Bps, Global.WaveIn.WaveIn.RecordingType.Mono, Global.WaveIn.WaveIn.BitResolutionType.SixteenBit)
         Assert.Equal(CInt(Global.WaveIn.WaveIn.InternalError.errCouldNotOpenFile), Failed)
@@ -59,6 +63,7 @@ Public Class RecordingTests
         Assert.Equal(0, Data.Length Mod 800)
         Assert.InRange(Data.Length, 8000, 24000)
         Assert.Equal(Data.Length \ 800, Buffers)
+        Assert.Equal(400, Length)
         For I As Integer = 0 To 7999 Step 997
             Assert.Equal(CShort(I * 4 - 16000), BitConverter.ToInt16(Data, I * 2))
         Next
@@ -98,6 +103,9 @@ Public Class RecordingTests
         F.cboSampleRate.SelectedItem = "22050"
         F.cboBits.SelectedItem = "16"
         F.optMono.Checked = True
+        ' Each buffer reaches the window as its 1102 samples.
+        Dim Lengths As New List(Of Integer)
+        AddHandler CType(GetType(frmLyrical).GetField("_MyWav", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(F), Global.Lyrical.WaveIn).AddWaveBuffer16, Sub(Buffer) Lengths.Add(Buffer.Length)
         Using Answer As New DialogAnswerer(DialogResult.Yes)
             F.btnStartRecording.PerformClick()
         End Using
@@ -105,6 +113,8 @@ Public Class RecordingTests
         Dim Clip As Color = F.lblClip.BackColor
         F.btnStopRecording.PerformClick()
         Environment.SetEnvironmentVariable("LYRICAL_WAVE_INPUT", Nothing)
+        Assert.NotEmpty(Lengths)
+        Assert.All(Lengths, Sub(L) Assert.Equal(1102, L))
         ' The quiet voice never clips.
         Assert.Equal(Color.White.ToArgb, Clip.ToArgb)
 
@@ -163,5 +173,13 @@ Public Class RecordingTests
         Sixteen(51) = 0
         F.DrawWave16(Sixteen)
         Assert.Equal(Color.Red.ToArgb, F.lblClip.BackColor.ToArgb)
+        ' The samples span the picture's width: a loud second half is drawn high on its right.
+        For I As Integer = 50 To 99
+            Sixteen(I) = 30000
+        Next
+        F.DrawWave16(Sixteen)
+        Dim Wave As Bitmap = CType(F.pnlWave.BackgroundImage, Bitmap)
+        Dim Top As Integer = Enumerable.Range(0, Wave.Height).First(Function(Y) Wave.GetPixel(Wave.Width * 3 \ 4, Y).ToArgb <> Color.White.ToArgb)
+        Assert.InRange(Top, 0, Wave.Height \ 4)
     End Sub
 End Class
