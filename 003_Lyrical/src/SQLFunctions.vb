@@ -66,6 +66,10 @@ Public Module SQLFunctions
         Select Case LCase(SQLType)
             Case "numeric", "decimal"
                 Return 18
+            Case "float"
+                Return 53
+            Case "real"
+                Return 24
 
         End Select
 
@@ -73,10 +77,6 @@ Public Module SQLFunctions
     Public Function SqlTypeScale(ByVal SQLType As String) As Integer
         ' Types not listed fall through and return 0.
         Select Case LCase(SQLType)
-            Case "float"
-                Return 53
-            Case "real"
-                Return 24
             Case "numeric", "decimal"
                 Return 0
         End Select
@@ -89,7 +89,7 @@ Public Module SQLFunctions
     ''' "server,port" with DBMSSOCN connects over TCP/IP to that port. Persist Security Info=False
     ''' keeps the password out of ConnectionString once open.
     ''' </summary>
-    Public Sub InitCon(ByRef con As SqlConnection, ByVal Server As String, ByVal DB As String, ByVal User As String, ByVal Pwd As String, Optional ByVal Port As Integer = 1422, Optional ByVal Timeout As Integer = 15)
+    Public Sub InitCon(ByRef con As SqlConnection, ByVal Server As String, ByVal DB As String, ByVal User As String, ByVal Pwd As String, Optional ByVal Port As Integer = 1433, Optional ByVal Timeout As Integer = 15)
         Dim ConString As String
 
         Try
@@ -255,7 +255,7 @@ Public Module SQLFunctions
                 Case "smalldatetime"
                     SetParams(4, 0, 0)
                 Case "smallint"
-                    SetParams(2, 0, 0)
+                    SetParams(2, 5, 0)
                 Case "smallmoney"
                     SetParams(4, 10, 4)
                 Case "sql_variant"

@@ -70,7 +70,7 @@ Public Class clsVarList
             Try
                 _Names(_Values.IndexOf(Val)) = Value
             Catch Ex As Exception
-                If AutoAdd Then Dim TmpName As String = "NAME" & CStr(_Names.Count) : add(TmpName, Val)
+                If AutoAdd Then add(Value, Val)
             End Try
         End Set
     End Property
@@ -96,7 +96,7 @@ Public Class clsVarList
             Try
                 _Names(_Values.IndexOf(Val)) = Value
             Catch Ex As Exception
-                If AutoAdd Then Dim TmpName As String = "NAME" & CStr(_Names.Count) : add(TmpName, Val)
+                If AutoAdd Then add(Value, Val)
             End Try
         End Set
     End Property
@@ -114,7 +114,7 @@ Public Class clsVarList
             Try
                 _Names(Index) = Value
             Catch Ex As Exception
-                If AutoAdd Then Dim TmpName As String = "NAME" & CStr(Index) : insert(Index, TmpName, "")
+                If AutoAdd Then insert(Index, Value, "")
             End Try
         End Set
     End Property
@@ -132,7 +132,7 @@ Public Class clsVarList
             Try
                 _Names(Index) = Value
             Catch Ex As Exception
-                If AutoAdd Then Dim TmpName As String = "NAME" & CStr(Index) : insert(Index, TmpName, "")
+                If AutoAdd Then insert(Index, Value, "")
             End Try
         End Set
     End Property
@@ -236,8 +236,8 @@ Public Class clsVarList
     End Property
 
     Public Sub SortNames(Optional ByVal Reverse As Boolean = False)
-        ' Each sorted name takes the value found at that name's first position in this unsorted
-        ' copy.
+        ' Each sorted name takes the value at that name's first position in this unsorted copy
+        ' not yet taken, so entries of the same name keep their own values.
         Dim TmpNames As ArrayList = _Names.Clone
         Dim TmpValues As ArrayList = New ArrayList
         _Names.Sort()
@@ -245,6 +245,7 @@ Public Class clsVarList
         Dim j As Integer
         For i = 0 To _Names.Count - 1
             j = TmpNames.IndexOf(_Names(i))
+            TmpNames(j) = New Object
             TmpValues.Add(_Values(j))
         Next
         _Values = TmpValues
@@ -273,7 +274,9 @@ Public Class clsVarList
         ' mix of strings and numbers.
         _Values.Sort()
         For i = 0 To _Values.Count - 1
+            ' A taken position is blanked, so equal values keep their own names.
             j = TmpValues.IndexOf(_Values(i))
+            TmpValues(j) = New Object
             TmpNames.Add(_Names(j))
         Next
         _Names = TmpNames

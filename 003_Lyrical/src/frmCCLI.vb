@@ -54,6 +54,7 @@ Public Class frmCCLI
                 btnDownload.Enabled = True
             End If
         Catch ex As Exception
+            XBOX(ex.Message, MsgBoxStyle.OkOnly, "", "YES", "NO", "OK", "CANCEL")
         End Try
 
         HideAnx()
@@ -115,7 +116,7 @@ Public Class frmCCLI
         Dim ActionURL As String
         ActionURL = CCLISite & "/CCLI_Services/SongSelect/SearchResults.cfm"
         Dim SearchText As String = txtSearch.Text.Trim()
-        postData = "search_words=" & HttpUtility.HtmlEncode(SearchText)
+        postData = "search_words=" & HttpUtility.UrlEncode(SearchText)
         ' Page 1 starts a new result set. Later pages send a navigation request, e.g. page 3 adds
         ' "&resetPage=no&SSLSResultsaction=nav&SSLSResultspage=3".
         If PageNum = 1 Then
@@ -172,7 +173,7 @@ Public Class frmCCLI
                 PageNum = PageNum + 1
             Loop
         Catch ex As Exception
-
+            XBOX(ex.Message, MsgBoxStyle.OkOnly, "", "YES", "NO", "OK", "CANCEL")
         End Try
         HideAnx()
     End Sub
@@ -218,12 +219,12 @@ Public Class frmCCLI
             Else
                 'Get the AuthorData
                 P = S.IndexOf("nowrap", P)
-                If P < NP Then 'Valid
+                If P <> -1 And P < NP Then 'Valid
                     P = S.IndexOf(">", P) + 1
                     Auth = S.Substring(P, S.IndexOf("<", P) - P)
                     'Next, we get the Copyright data
                     P = S.IndexOf("nowrap", P)
-                    If P < NP Then
+                    If P <> -1 And P < NP Then
                         'get Crit
                         P = S.IndexOf(">", P) + 1
                         Crit = S.Substring(P, S.IndexOf("<", P) - P)
@@ -244,9 +245,9 @@ Public Class frmCCLI
                 System.Windows.Forms.Application.DoEvents()
                 Fnd = False
             End If
-            ' The next result is looked for from NP at the latest, so a row whose author or copyright
-            ' cell is missing does not hide the row after it.
-            P = S.IndexOf("dsp_SongDetail.cfm?song_id=", Math.Min(P, NP))
+            ' The next result is looked for from NP, so a row whose author or copyright cell is
+            ' missing does not hide the row after it.
+            P = S.IndexOf("dsp_SongDetail.cfm?song_id=", NP)
         Loop
 
         Return SuccessfulPage
@@ -298,7 +299,7 @@ Public Class frmCCLI
             lvCCLI.SelectedItems(0).Tag = Stx
 
         Catch ex As Exception
-
+            XBOX(ex.Message, MsgBoxStyle.OkOnly, "", "YES", "NO", "OK", "CANCEL")
         End Try
         HideAnx()
     End Sub
@@ -335,35 +336,39 @@ Public Class frmCCLI
         Dim L As Integer
         Dim Stx As String
         ShowAnx("Downloading")
-        ' Every click inserts one new row for each ticked song. Nothing checks for a copy that
-        ' already exists.
-        For L = 0 To lvCCLI.Items.Count - 1
-            LItem = lvCCLI.Items(L)
-            If LItem.Checked Then
-                'Grab the Lyrics
-                If LItem.Tag = "" Then
-                    'We have to first get them
-                    Stx = ParseLyrics(LoadLyrics(LItem.Text))
-                    LItem.Tag = Stx
-                Else
-                    Stx = LItem.Tag
+        Try
+            ' Every click inserts one new row for each ticked song. Nothing checks for a copy that
+            ' already exists.
+            For L = 0 To lvCCLI.Items.Count - 1
+                LItem = lvCCLI.Items(L)
+                If LItem.Checked Then
+                    'Grab the Lyrics
+                    If LItem.Tag = "" Then
+                        'We have to first get them
+                        Stx = ParseLyrics(LoadLyrics(LItem.Text))
+                        LItem.Tag = Stx
+                    Else
+                        Stx = LItem.Tag
+                    End If
+                    'Add the record to the DB
+                    RS.Open("Select * From Songs Where ID = -1")
+                    RS.AddNew()
+                    ' Title, author and catalogue are cut to 100 characters, e.g. a 130-character
+                    ' title keeps its first 100.
+                    RS("Title", True) = Strings.Left(LItem.SubItems(1).Text, 100)
+                    RS("Artist", True) = Strings.Left(LItem.SubItems(2).Text, 100)
+                    RS("Album", True) = Strings.Left(LItem.SubItems(3).Text, 100)
+                    RS("Lyrics", True) = Stx
+                    ' Stores the ID as e.g. "CCLI#12345", so the song can be traced back to the
+                    ' catalogue.
+                    RS("Notes", True) = "CCLI#" & LItem.Text
+                    RS.Update()
+                    RS.Close()
                 End If
-                'Add the record to the DB
-                RS.Open("Select * From Songs Where ID = -1")
-                RS.AddNew()
-                ' Title, author and catalogue are cut to 100 characters, e.g. a 130-character
-                ' title keeps its first 100.
-                RS("Title", True) = Strings.Left(LItem.SubItems(1).Text, 100)
-                RS("Artist", True) = Strings.Left(LItem.SubItems(2).Text, 100)
-                RS("Album", True) = Strings.Left(LItem.SubItems(3).Text, 100)
-                RS("Lyrics", True) = Stx
-                ' Stores the ID as e.g. "CCLI#12345", so the song can be traced back to the
-                ' catalogue.
-                RS("Notes", True) = "CCLI#" & LItem.Text
-                RS.Update()
-                RS.Close()
-            End If
-        Next
+            Next
+        Catch ex As Exception
+            XBOX(ex.Message, MsgBoxStyle.OkOnly, "", "YES", "NO", "OK", "CANCEL")
+        End Try
         HideAnx()
     End Sub
 

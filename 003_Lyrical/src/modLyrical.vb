@@ -156,6 +156,7 @@ Module modLyrical
         Try
             S = Client.OpenRead(URL)
             RV = (New System.IO.StreamReader(S)).ReadToEnd
+            S.Close()
         Catch
             RV = ""
         End Try
@@ -220,7 +221,7 @@ Module modLyrical
         S = S.Replace("&#8217;", "'")
         S = S.Replace("&#8220;", Chr(147))
         S = S.Replace("&#8221;", Chr(148))
-        S = S.Replace("'&#8212", "-")
+        S = S.Replace("&#8212;", "-")
 
         S = S.Replace("</p>", vbNewLine)
         S = S.Replace("</P>", vbNewLine)
@@ -228,6 +229,8 @@ Module modLyrical
             Y = S.Substring(X, 1)
             If Y = "<" Then
                 X = S.IndexOf(">", X)
+                ' A tag left open runs to the end.
+                If X = -1 Then Exit For
             Else
                 RV += Y
             End If
@@ -338,7 +341,7 @@ Nxt:
         Dim A As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
         Dim AName As String = A.GetName.Name.ToString
         Dim S As System.IO.Stream = A.GetManifestResourceStream(AName & "." & FName)
-        Dim B(CInt(S.Length)) As Byte
+        Dim B(CInt(S.Length) - 1) As Byte
         Dim I As Integer
         S.Read(B, 0, CInt(S.Length))
         I = FreeFile()
@@ -492,6 +495,7 @@ Nxt:
         Dim R2 As New Rectangle(0, 0, BackIMG.Width, BackIMG.Height)
         Dim g As Graphics = Graphics.FromImage(BMP)
         g.DrawImage(BackIMG, R1, R2, GraphicsUnit.Pixel)
+        g.Dispose()
         FRM.pnlback.BackgroundImage = BMP
 
         Dim ptop As Single = CSng(CT("TOP", ""))
@@ -504,6 +508,7 @@ Nxt:
         R2 = New Rectangle(0, 0, BackIMG.Width, CInt(BackIMG.Height * ptop))
         g = Graphics.FromImage(BMP)
         g.DrawImage(BackIMG, R1, R2, GraphicsUnit.Pixel)
+        g.Dispose()
         FRM.pnlTOP.BackgroundImage = BMP
 
         Dim pHeight As Single = 1.0! - (CSng(CT("TOP", "")) + CSng(CT("HEIGHT", "")))
@@ -517,6 +522,7 @@ Nxt:
         R2 = New Rectangle(0, CInt(BackIMG.Height * (1.0! - pHeight)), BackIMG.Width, CInt(BackIMG.Height * pHeight))
         g = Graphics.FromImage(BMP)
         g.DrawImage(BackIMG, R1, R2, GraphicsUnit.Pixel)
+        g.Dispose()
         FRM.pnlBOTTOM.BackgroundImage = BMP
 
         FRM.rtfPreview.Left = CInt(FRM.pnlback.Width * CSng(CT("LEFT", "")))
@@ -543,6 +549,7 @@ Nxt:
         Dim R2 As New Rectangle(0, 0, BackIMG.Width, BackIMG.Height)
         Dim g As Graphics = Graphics.FromImage(BMP)
         g.DrawImage(BackIMG, R1, R2, GraphicsUnit.Pixel)
+        g.Dispose()
         FRM.pnlback.BackgroundImage = BMP
 
         Dim ptop As Single = CSng(CT("TOP", ""))
@@ -555,6 +562,7 @@ Nxt:
         R2 = New Rectangle(0, 0, BackIMG.Width, CInt(BackIMG.Height * ptop))
         g = Graphics.FromImage(BMP)
         g.DrawImage(BackIMG, R1, R2, GraphicsUnit.Pixel)
+        g.Dispose()
         FRM.pnlTop.BackgroundImage = BMP
 
         Dim pHeight As Single = 1.0! - (CSng(CT("TOP", "")) + CSng(CT("HEIGHT", "")))
@@ -568,6 +576,7 @@ Nxt:
         R2 = New Rectangle(0, CInt(BackIMG.Height * (1.0! - pHeight)), BackIMG.Width, CInt(BackIMG.Height * pHeight))
         g = Graphics.FromImage(BMP)
         g.DrawImage(BackIMG, R1, R2, GraphicsUnit.Pixel)
+        g.Dispose()
         FRM.pnlBOTTOM.BackgroundImage = BMP
 
         FRM.rtfPreview.Left = CInt(FRM.pnlback.Width * CSng(CT("LEFT", "")))
@@ -699,6 +708,7 @@ Nxt:
             Try
                 RS = Dir(Path)
             Catch ex As Exception
+                ANX.Dispose()
                 Exit Sub
             End Try
 
@@ -730,8 +740,10 @@ Nxt:
                 R = New Rectangle(0, 0, Obj.Width, CInt(Obj.Width * (BMP.Height / BMP.Width)))
                 R.Y = CInt(R.Y + ((Obj.Height - R.Height) / 2))
             End If
-            Obj.CreateGraphics.Clear(BackColor)
-            Obj.CreateGraphics.DrawImage(BMP, R)
+            Dim G As Graphics = Obj.CreateGraphics
+            G.Clear(BackColor)
+            G.DrawImage(BMP, R)
+            G.Dispose()
         End Sub
 
         Public Sub Load(ByVal ID As Integer)

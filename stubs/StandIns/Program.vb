@@ -178,7 +178,7 @@ Public Class SongService
                 Return Page("<h1>Log In</h1><p>The login ID or password is not correct.</p>")
             Case "/ccli_services/songselect/searchresults.cfm"
                 If Not LoggedIn(Request) Then Return Page("<h1>Log In</h1><p>Please log in to search.</p>")
-                Dim Words() As String = Web.HttpUtility.HtmlDecode(If(Request.Form("search_words"), "")).ToLowerInvariant.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+                Dim Words() As String = If(Request.Form("search_words"), "").ToLowerInvariant.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
                 Dim Found As List(Of String()) = Songs.Where(Function(S) Words.Length > 0 AndAlso Words.All(Function(W) (S(2) & " " & S(3)).ToLowerInvariant.Contains(W))).ToList
                 If Found.Count = 0 Then Return Page("<p>No Songs Were Found</p>")
                 Dim Number As Integer = If(Request.Form("resetPage") = "yes", 1, CInt(Val(Request.Form("SSLSResultspage"))))

@@ -15,10 +15,10 @@ Public Class OnlineTests
             String.Format(Row, "12", "No Author", "", "2002 Music") &
             "<tr><td><a href=""dsp_SongDetail.cfm?song_id=13""><img></a></td></tr>" &
             "<tr><td><a href=""dsp_SongDetail.cfm?song_id=13"">Featured</a></td><td nowrap>Other</td></tr>" &
-            String.Format(Row, "14", "No Copyright", "Writer", "") & "</table>"
+            String.Format(Row, "14", "No Copyright", "Writer", "") & "<tr><td><a href=""dsp_SongDetail.cfm?song_id=15"">Bare</a></td></tr></table>"
         Assert.True(C.GetResultPage(Page))
         Dim Rows = C.lvCCLI.Items.Cast(Of ListViewItem).Select(Function(I) String.Join("|", I.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(S) S.Text))).ToArray
-        Assert.Equal({"11|Full|Writer|2001 Music", "12|No Author||2002 Music", "13|Featured|Other|", "14|No Copyright|Writer|"}, Rows)
+        Assert.Equal({"11|Full|Writer|2001 Music", "12|No Author||2002 Music", "13|Featured|Other|", "14|No Copyright|Writer|", "15|Bare||"}, Rows)
         ' The titled half of an empty-title pair shows in yellow.
         Assert.Equal(Color.Yellow, C.lvCCLI.Items(2).ForeColor)
         Assert.NotEqual(Color.Yellow, C.lvCCLI.Items(3).ForeColor)
@@ -29,8 +29,10 @@ Public Class OnlineTests
     Public Sub LyricsAreReadFromTheDetailPage()
         Dim C As New frmCCLI
         Dim Page As String = "<html><body><table><tr><td>Amazing Grace</td></tr></table><table><tr><td><div class=""LyricContent"">" &
-            "<p>Amazing grace, how sweet the sound</p><p>&nbsp;</p><p>I once was lost, but now I&#8217;m found</p></div></td></tr></table></body></html>"
-        Assert.Equal("Amazing grace, how sweet the sound" & vbNewLine & " " & vbNewLine & "I once was lost, but now I'm found", C.ParseLyrics(Page))
+            "<p>Amazing grace, how sweet the sound</p><p>&nbsp;</p><p>I once was lost, but now I&#8217;m found &#8212; free</p></div></td></tr></table></body></html>"
+        Assert.Equal("Amazing grace, how sweet the sound" & vbNewLine & " " & vbNewLine & "I once was lost, but now I'm found - free", C.ParseLyrics(Page))
+        ' A tag left open at the end is dropped.
+        Assert.Equal("I once was lost", FixHTML("I once was lost<br"))
         Assert.Equal("Lyrics for this song are unavailable at this time.", C.ParseLyrics("<html><body><table><tr><td>Song Details</td></tr></table><p>Lyrics for this song are unavailable at this time.</p></body></html>"))
     End Sub
 
@@ -59,18 +61,22 @@ Public Class OnlineTests
             C.SearchCCLI()
             Assert.Contains(Answer.Seen, Function(S) S.Contains("No Songs Were Found"))
             Assert.Empty(C.lvCCLI.Items)
+            ' A download that fails is told, and the window is given back.
+            C.txtSearch.Text = "abide"
+            C.SearchCCLI()
+            C.lvCCLI.Items(0).Checked = True
+            Server.Stop()
+            C.btnDownload.PerformClick()
+            Assert.True(C.Enabled)
+            Assert.Equal(2, Answer.Seen.Count)
         End Using
         C.Close()
-        Server.Stop()
     End Sub
 
     <Fact>
     Public Sub UpdateIsOfferedOnlyForANewerVersion()
         Dim Folder As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString)).FullName
         Dim Server As HttpServer = Serve(AddressOf New UpdateProxy({Folder}).Answer)
-        ' URLToString leaves each response open, which does the program no harm as it asks once a
-        ' start; more connections let the test ask several times.
-        Net.ServicePointManager.DefaultConnectionLimit = 10
         Dim Saved As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
         Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:" & Server.Port)
         Try
