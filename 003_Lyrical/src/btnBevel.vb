@@ -388,6 +388,7 @@ Public Class btnBevel
         Dim G As Graphics, a, b As Object, X, Y As Integer, oX, oY As Integer
         If _Text = "A" Then System.Windows.Forms.Application.DoEvents()
         Dim C As Control = GetRoot(Me.Parent, oX, oY)
+        If Not IsNothing(bmpBACK) Then bmpBACK.Dispose()
         bmpBACK = New Bitmap(Me.Width, Me.Height)
         G = Graphics.FromImage(bmpBACK)
         ' X and Y are the right and bottom edges of the button in the root's coordinates.
@@ -419,6 +420,7 @@ Public Class btnBevel
             Catch : G.Clear(_Backcolor)
             End Try
         End If
+        G.Dispose()
     End Sub
 
 
@@ -460,7 +462,7 @@ Public Class btnBevel
             bmpFRONT = New Bitmap(bmpBACK)
         Else
             Try
-                bmpFRONT = New Bitmap(Me.BackgroundImage)
+                bmpFRONT = New Bitmap(Me.BackgroundImage, Me.Width, Me.Height)
             Catch
                 bmpFRONT = New Bitmap(Me.Width, Me.Height)
                 Dim G As Graphics = Graphics.FromImage(bmpFRONT)
@@ -567,9 +569,12 @@ Public Class btnBevel
     ''' OnPaint can repeat the last look.
     ''' </summary>
     Public Sub DrawUp()
-        Me.CreateGraphics.DrawImage(bmpUP, 0, 0)
+        Dim G As Graphics = Me.CreateGraphics
+        G.DrawImage(bmpUP, 0, 0)
+        If Not IsNothing(bmpCUR) Then bmpCUR.Dispose()
         bmpCUR = CType(bmpUP.Clone, Bitmap)
-        DrawText(Me.CreateGraphics)
+        DrawText(G)
+        G.Dispose()
     End Sub
 
     ''' <summary>
@@ -650,15 +655,15 @@ Public Class btnBevel
         If Me.Width = 0 Or Me.Height = 0 Then Exit Sub
         bmpDISDOWN = CType(bmpDOWN.Clone, Bitmap)
         Dim i, j As Integer
-        For i = _Bevel To (bmpDISDOWN.Width - _Bevel) Step 2
-            For j = _Bevel To (bmpDISDOWN.Height - _Bevel) Step 2
+        For i = _Bevel To (bmpDISDOWN.Width - 1 - _Bevel) Step 2
+            For j = _Bevel To (bmpDISDOWN.Height - 1 - _Bevel) Step 2
                 bmpDISDOWN.SetPixel(i, j, Color.Gray)
             Next
         Next
         bmpDISUP = CType(bmpUP.Clone, Bitmap)
 
-        For i = _Bevel To (bmpDISUP.Width - _Bevel) Step 2
-            For j = _Bevel To (bmpDISUP.Height - _Bevel) Step 2
+        For i = _Bevel To (bmpDISUP.Width - 1 - _Bevel) Step 2
+            For j = _Bevel To (bmpDISUP.Height - 1 - _Bevel) Step 2
                 bmpDISUP.SetPixel(i, j, Color.Gray)
             Next
         Next
@@ -808,6 +813,7 @@ Public Class btnBevel
             If _EmbossText Then
                 B = New SolidBrush(Invert(Me.ForeColor))
                 G.DrawString(_Text, _Font, B, newX, newY)
+                B.Dispose()
             End If
             B = New SolidBrush(Me.ForeColor)
             G.DrawString(_Text, _Font, B, X, Y)
@@ -815,9 +821,11 @@ Public Class btnBevel
             ' Disabled text is a white offset copy under text in BackColor darkened by 0.25.
             B = New SolidBrush(Color.White)
             G.DrawString(_Text, _Font, B, newX, newY)
+            B.Dispose()
             B = New SolidBrush(Darken(BackColor, 0.25))
             G.DrawString(_Text, _Font, B, X, Y)
         End If
+        B.Dispose()
     End Sub
 
     ''' <summary>

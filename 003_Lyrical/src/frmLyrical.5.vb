@@ -510,9 +510,9 @@ Partial Public Class frmLyrical
             For i = 1 To lns.Length - 1
                 buf = lns(i).Trim
 
-                ' The search starts from the previous match, so repeated lines map to their own
-                ' positions in order.
-                start = .IndexOf(buf, start)
+                ' The search starts after the previous line's match, so repeated lines map to their
+                ' own positions in order.
+                start = .IndexOf(buf, start + last.Length)
 
                 If last = "" And buf <> "" Then SlideStops.Add("P" & (rtfText.GetPositionFromCharIndex(start).Y + pnlBlankTop.Height))
                 last = buf
@@ -669,8 +669,9 @@ Partial Public Class frmLyrical
         If CurTic > curSong.PauseLength Then
             sldA.SlideText = "SCROLL"
             SlideVal = 1
-            DoScroll()
+            ' Counting starts again before the scroll, so a tick while it runs does not scroll too.
             CurTic = 0
+            DoScroll()
         Else
             sldA.SlideText = curSong.PauseLength - CurTic + 1
         End If

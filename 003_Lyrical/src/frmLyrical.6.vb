@@ -550,7 +550,7 @@ Partial Public Class frmLyrical
         If Diag.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
 
         ' The recording panel stays disabled until encoding reports completion in Progress or
-        ' Done.
+        ' Done, or the encoder fails to start.
         pnlRecord.Enabled = False
 
         Dim T As String = Diag.FileName
@@ -561,12 +561,14 @@ Partial Public Class frmLyrical
         MyLame.Options = "-h -V" & cboVBR.SelectedIndex
 
 
+        ' An encoder that does not start gives the panel back and leaves the recording unsaved.
         If MyLame.Start() = True Then
             MP3ANX = New clsANX
             MP3ANX.Show("Encoding MP3")
+            Saved = True
+        Else
+            pnlRecord.Enabled = True
         End If
-
-        Saved = True
 
     End Sub
     Private Sub MyLame_Progress(ByRef Progress As LameProgress) Handles MyLame.Progress

@@ -157,6 +157,10 @@ Public Class MainWindowTests
         Assert.Equal("Next Song", curSong.Title)
         F.ChangeSelection(1)
         Assert.Equal("Verses", curSong.Title)
+        ' A verse that starts with the line that ended the one before stops at its own line.
+        F.rtfText.Text = "Praise him" & vbLf & "Hallelujah" & vbLf & vbLf & "Hallelujah" & vbLf & "again"
+        F.CalcSlideStops()
+        Assert.Equal("P" & (F.rtfText.GetPositionFromCharIndex(F.rtfText.Text.LastIndexOf("Hallelujah")).Y + F.pnlBlankTop.Height), CType(Field("SlideStops"), ArrayList)(2))
     End Sub
 
     <Fact>

@@ -129,6 +129,22 @@ Public Class RecordingTests
         For I As Integer = 0 To Data.Length \ 2 - 1
             Assert.Equal(Samples(I), BitConverter.ToInt16(Data, I * 2))
         Next
+        ' An encoder that can't be started leaves the panel usable and the recording unsaved.
+        Dim Lame As String = IO.Path.Combine(Application.StartupPath, "lame.exe")
+        IO.File.Move(Lame, Lame & ".away")
+        Try
+            ' The user names the file and clicks Save.
+            Using Answer As New DialogAnswerer(DialogResult.OK, Sub(D)
+                                                                    D.Controls.OfType(Of ComboBox).First(Function(X) X.Text = "").Text = IO.Path.Combine(IO.Path.GetTempPath, "x.mp3")
+                                                                    D.Controls.OfType(Of Button).First(Function(X) X.Text = "Save").PerformClick()
+                                                                End Sub)
+                F.SaveMP3()
+            End Using
+        Finally
+            IO.File.Move(Lame & ".away", Lame)
+        End Try
+        Assert.True(F.pnlRecord.Enabled)
+        Assert.False(CBool(GetType(frmLyrical).GetField("Saved", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(F)))
     End Sub
 
     Private Shared Function Level(ByVal F As frmLyrical) As Color

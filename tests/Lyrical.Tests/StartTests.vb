@@ -53,6 +53,20 @@ Public Class MainWindowStartTests
     End Sub
 
     <Fact>
+    Public Sub BevelButtonShadesAnImageFaceAndNoBevel()
+        Dim W As New Form
+        Dim B As New btnBevel
+        W.Controls.Add(B)
+        B.Size = New Size(40, 20)
+        ' A face image of another size is fitted to the button.
+        B.BackgroundImage = New Bitmap(80, 40)
+        B.Radius = 5
+        ' No bevel on an even width.
+        B.Bevel = 0
+        W.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub NagCountsDownAndUnlocks()
         Dim F As frmLyrical = MainWindow.Open()
         F.pnlPlaylist.Enabled = False
