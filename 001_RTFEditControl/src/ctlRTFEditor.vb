@@ -286,6 +286,7 @@ Public Class ctlRTFEditor
         Next
         rtf.SelectionStart = SelPos
         rtf.SelectionLength = SelLen
+        rtf.ResumeLayout()
     End Sub
 
     Private Sub mnuPaste_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPaste.Click
@@ -313,10 +314,13 @@ Public Class ctlRTFEditor
 
         CB = CType(System.Windows.Forms.Clipboard.GetDataObject.GetData(DataFormats.Bitmap), System.Drawing.Bitmap)
 
-        Dim bm As New Bitmap(CType(CB.Width * tMult, Int32), CType(CB.Height * tMult, Int32))
+        ' Each side keeps at least one pixel, so a scale near zero still gives an image.
+        Dim bm As New Bitmap(Math.Max(1, CType(CB.Width * tMult, Int32)), Math.Max(1, CType(CB.Height * tMult, Int32)))
         Dim g As Graphics
         g = Graphics.FromImage(bm)
         g.DrawImage(CB, New Rectangle(0, 0, bm.Width, bm.Height), New Rectangle(0, 0, CB.Width, CB.Height), GraphicsUnit.Pixel)
+        g.Dispose()
+        CB.Dispose()
 
         System.Windows.Forms.Clipboard.SetDataObject(bm)
         rtf.Paste()

@@ -281,18 +281,19 @@ Partial Public Class ctlSlider
             ' coordinates. The event fires on every left-button move, even one that does not
             ' change the position.
             Dim LastX As Integer = Me.pnlSlider.Left, LastY As Integer = Me.pnlSlider.Top
-            ' Each axis is bounded just before it moves. For the other axis FixBounds gets 0.
+            ' Each axis is bounded just before it moves. For the other axis FixBounds gets the grab
+            ' point, so that axis's grab point stays as it is.
             Select Case _SDir
                 Case SlideDirectionType.Vertical
-                    FixBounds(0, e.Y)
+                    FixBounds(x, e.Y)
                     Me.pnlSlider.Top += (e.Y - y)
                 Case SlideDirectionType.Horizontal
-                    FixBounds(e.X, 0)
+                    FixBounds(e.X, y)
                     Me.pnlSlider.Left += (e.X - x)
                 Case SlideDirectionType.Any
-                    FixBounds(0, e.Y)
+                    FixBounds(x, e.Y)
                     Me.pnlSlider.Top += (e.Y - y)
-                    FixBounds(e.X, 0)
+                    FixBounds(e.X, y)
                     Me.pnlSlider.Left += (e.X - x)
             End Select
             UpdateValue()

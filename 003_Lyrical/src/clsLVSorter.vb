@@ -53,12 +53,13 @@ Public Class clsLVSorter
         'Set the SortOrder
         Try
             ' Each click flips that column's flag, so repeated clicks alternate the order.
+            ' Sorting shows the direction the comparer below sorts in.
             If SortOrders(e.Column) = True Then
                 SortOrders(e.Column) = False
-                LV.Sorting = SortOrder.Ascending
+                LV.Sorting = SortOrder.Descending
             Else
                 SortOrders(e.Column) = True
-                LV.Sorting = SortOrder.Descending
+                LV.Sorting = SortOrder.Ascending
             End If
 
         Catch ex As Exception

@@ -115,9 +115,11 @@ Public Class frmBackGenerator
         ' Stretches the whole image to the panel size, so the preview may distort the picture's
         ' proportions.
         newGraphics.DrawImage(IMG, New Rectangle(0, 0, NewImage.Width, NewImage.Height), New Rectangle(0, 0, IMG.Width, IMG.Height), GraphicsUnit.Pixel)
+        newGraphics.Dispose()
         ' Sampled before BlendEdges, which overwrites the centre with the current colour.
         If SampleColor = True Then pnlSample.BackColor = NewImage.GetPixel(pnlSample.Left + pnlSample.Width / 2, pnlSample.Top + pnlSample.Height / 2)
         NewImage = Me.BlendEdges(NewImage, New RectangleF(pnlSample.Left, pnlSample.Top, pnlSample.Width, pnlSample.Height), pnlSample.BackColor)
+        If Not IsNothing(pnlImage.BackgroundImage) Then pnlImage.BackgroundImage.Dispose()
         pnlImage.BackgroundImage = NewImage
     End Sub
     ''' <summary>
@@ -249,7 +251,11 @@ Public Class frmBackGenerator
         Next
         Dim newGraphics As Graphics = Graphics.FromImage(BMP)
         ' Done last so the lyric area is solid BC over anything the fades wrote inside it.
-        newGraphics.FillRectangle(New SolidBrush(BC), Rect)
+        Dim Brush As New SolidBrush(BC)
+        newGraphics.FillRectangle(Brush, Rect)
+        Brush.Dispose()
+        newGraphics.Dispose()
+        PNB.Dispose()
         Return BMP
     End Function
     ''' <summary>
@@ -343,7 +349,7 @@ Public Class frmBackGenerator
             IMGi = BlendEdges(CType(IMG.Clone(), Bitmap), RC, pnlSample.BackColor)
             IMGi.Save(IO.Path.Combine("Backgrounds", txtName.Text & ".jpg"), Drawing.Imaging.ImageFormat.Jpeg)
         Catch ex As Exception
-
+            Call XBOX(ex.Message, MsgBoxStyle.OKOnly, "", "YES", "NO", "OK", "CANCEL")
         End Try
         ANX.Hide()
         ANX.Dispose()
@@ -355,11 +361,13 @@ Public Class frmBackGenerator
         openFileDialog.RestoreDirectory = True
         If openFileDialog.ShowDialog <> Windows.Forms.DialogResult.OK Then Exit Sub
         CurImage = openFileDialog.FileName
+        If Not IsNothing(IMG) Then IMG.Dispose()
         IMG = New Bitmap(openFileDialog.FileName)
         DrawImage(True)
     End Sub
     Public Function OpenBackground(ByVal FName As String)
         Dim V As clsVarList = GetSettingFile(FName, "|")
+        If Not IsNothing(IMG) Then IMG.Dispose()
         IMG = New Bitmap(IO.Path.Combine("Backgrounds", CStr(V("IMAGE", ""))))
         ' Position and size come straight from the file, without the range checks used while
         ' dragging.

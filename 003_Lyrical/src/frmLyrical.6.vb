@@ -184,7 +184,7 @@ Partial Public Class frmLyrical
         ANX.Show("Loading Backgrounds")
 
         ' The paths are relative to the current directory. Every .INI needs a matching .jpg, or
-        ' the Bitmap constructor throws.
+        ' the Bitmap constructor throws, and the loading window goes first.
         CurFile = Dir("Backgrounds\*.INI")
 
         Dim I As Integer
@@ -203,7 +203,12 @@ Partial Public Class frmLyrical
 
             ANX.Text = "Loading: " & T
 
-            IMG = New Bitmap(IO.Path.Combine("Backgrounds", T & ".jpg"))
+            Try
+                IMG = New Bitmap(IO.Path.Combine("Backgrounds", T & ".jpg"))
+            Catch
+                ANX.Dispose()
+                Throw
+            End Try
 
             Curimg = New Bitmap(64, 64)
 
@@ -211,6 +216,7 @@ Partial Public Class frmLyrical
             graph = Graphics.FromImage(Curimg)
 
             graph.DrawImage(IMG, New Rectangle(0, 0, 64, 64), New Rectangle(0, 0, IMG.Width, IMG.Height), GraphicsUnit.Pixel)
+            graph.Dispose()
 
             ilstBackgrounds.Images.Add(Curimg)
 
@@ -346,11 +352,12 @@ Partial Public Class frmLyrical
             LastX = X2
             LastY = Y2
 
-            G.DrawLine(New Pen(Color.Black), X1, Y1, X2, Y2)
+            G.DrawLine(Pens.Black, X1, Y1, X2, Y2)
 
             If VU > Set2 Then Set2 = VU
         Next
 
+        G.Dispose()
         pnlWave.BackgroundImage = IMG
 
 
@@ -378,7 +385,10 @@ Partial Public Class frmLyrical
                 C = Color.Red
         End Select
 
-        G.FillRectangle(New SolidBrush(C), 0, CSng(IMG.Height - ((Set2 / 100) * IMG.Height)), IMG.Width, IMG.Height)
+        Dim Brush As New SolidBrush(C)
+        G.FillRectangle(Brush, 0, CSng(IMG.Height - ((Set2 / 100) * IMG.Height)), IMG.Width, IMG.Height)
+        Brush.Dispose()
+        G.Dispose()
 
         ' The clip warning latches red and is only cleared by clicking the label or stopping the
         ' recording.
@@ -444,12 +454,13 @@ Partial Public Class frmLyrical
             LastX = X2
             LastY = Y2
 
-            G.DrawLine(New Pen(Color.Black), X1, Y1, X2, Y2)
+            G.DrawLine(Pens.Black, X1, Y1, X2, Y2)
 
 
             If VU > Set2 Then Set2 = VU
         Next
 
+        G.Dispose()
         pnlWave.BackgroundImage = IMG
 
         IMG = New Bitmap(pnlVolume.Width, pnlVolume.Height)
@@ -476,7 +487,10 @@ Partial Public Class frmLyrical
                 C = Color.Red
         End Select
 
-        G.FillRectangle(New SolidBrush(C), 0, CSng(IMG.Height - ((Set2 / 100) * IMG.Height)), IMG.Width, IMG.Height)
+        Dim Brush As New SolidBrush(C)
+        G.FillRectangle(Brush, 0, CSng(IMG.Height - ((Set2 / 100) * IMG.Height)), IMG.Width, IMG.Height)
+        Brush.Dispose()
+        G.Dispose()
 
         If Set2 > 99 Then lblClip.BackColor = Color.Red
 

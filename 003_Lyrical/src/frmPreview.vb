@@ -19,6 +19,10 @@ Public Class frmPreview
         ScaleWidth = modLyrical.Lyrical.rtfEditor.RTFObject.Width
     End Sub
 
+    Private Sub frmPreview_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        RemoveHandler modLyrical.curSong.Changed, AddressOf SongChanged
+    End Sub
+
     Dim LastText, CurBackFile As String
     Dim IsProjection As Boolean
     Private ScaleWidth As Integer
@@ -124,7 +128,7 @@ Public Class frmPreview
         lY = e.Y
     End Sub
 
-    Private Sub frmPreview_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseMove, pnlback.MouseDown
+    Private Sub frmPreview_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseMove, pnlback.MouseMove
         If e.Button = MouseButtons.Middle Then
             Me.Top = Me.Top + (e.Y - lY)
             Me.Left = Me.Left + (e.X - lX)

@@ -63,7 +63,9 @@ Public Module modCustomMsgBox
         '  if it's going to be longer than 3/4 screen and if so adjust form to 3/4 and add scrollbars.   _
         '  After that it's just a question of matching the text box to the height of the form to be safe
 
-        MSG_FORM.Height = MSG_TXT.CreateGraphics().MeasureString(Prompt, MSG_TXT.Font, MSG_TXT.Width).Height + 50
+        Dim G As Graphics = MSG_TXT.CreateGraphics()
+        MSG_FORM.Height = G.MeasureString(Prompt, MSG_TXT.Font, MSG_TXT.Width).Height + 50
+        G.Dispose()
 
         ' Caps the form at 3/4 of the working area (e.g. 1040 high gives 780) and lets the text
         ' scroll instead.
@@ -182,17 +184,18 @@ Public Module modCustomMsgBox
     '
     Private Sub TXT_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs)
         ' A disabled box can't be selected or shaded while the mouse is over it. It is re-enabled
-        ' on leave. This is a late-bound call.
-        sender.enabled = False
+        ' on leave. This is a late-bound call. A box with a scrollbar stays enabled, so it scrolls.
+        If MSG_TXT.ScrollBars = ScrollBars.None Then sender.enabled = False
     End Sub
     Private Sub TXT_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
         sender.enabled = True
     End Sub
     Private Sub InitCustomMsgBox(Optional ByVal YESTXT As String = "YES", Optional ByVal NOTXT As String = "NO", Optional ByVal OKTXT As String = "OK", Optional ByVal CANCELTXT As String = "CANCEL")
         Try
-            ' Disposing the form also disposes the previous box's controls. Any error from the old
-            ' form is ignored.
+            ' Disposing the form also disposes the previous box's controls, but not their fonts. Any
+            ' error from the old form is ignored.
             MSG_FORM.Dispose()
+            MSG_TXT.Font.Dispose() : MSG_YES.Font.Dispose() : MSG_NO.Font.Dispose() : MSG_OK.Font.Dispose() : MSG_CANCEL.Font.Dispose()
         Catch ex As Exception
         End Try
         MSG_FORM = New Form

@@ -50,8 +50,10 @@ Public Class MainWindowTests
         Dim ColumnClick As Reflection.MethodInfo = GetType(ListView).GetMethod("OnColumnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         ColumnClick.Invoke(F.lvResults, {New ColumnClickEventArgs(0)})
         Assert.Equal({"Abide With Me", "Amazing Grace", "Be Thou My Vision"}, Titles(F.lvResults))
+        Assert.Equal(SortOrder.Ascending, F.lvResults.Sorting)
         ColumnClick.Invoke(F.lvResults, {New ColumnClickEventArgs(0)})
         Assert.Equal({"Be Thou My Vision", "Amazing Grace", "Abide With Me"}, Titles(F.lvResults))
+        Assert.Equal(SortOrder.Descending, F.lvResults.Sorting)
         ColumnClick.Invoke(F.lvResults, {New ColumnClickEventArgs(1)})
         Assert.Equal({"Artist of Abide With Me", "Artist of Amazing Grace", "Artist of Be Thou My Vision"}, Titles(F.lvResults, 1))
     End Sub
@@ -224,6 +226,16 @@ Public Class MainWindowTests
         GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Gen.pnlSample, {New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0)})
         Gen.txtName.Text = "Steel"
         Gen.btnSave.PerformClick()
+        ' A background that can't be written is told, not passed over.
+        Dim Blocked As String = IO.Path.Combine("Backgrounds", "Blocked.jpg")
+        IO.Directory.CreateDirectory(Blocked)
+        Gen.txtName.Text = "Blocked"
+        Using Answer As New DialogAnswerer(DialogResult.OK)
+            Gen.btnSave.PerformClick()
+            Assert.Single(Answer.Seen)
+        End Using
+        IO.Directory.Delete(Blocked)
+        IO.File.Delete(IO.Path.Combine("Backgrounds", "Blocked.INI"))
         Gen.Close()
         F.LoadBackgroundIcons()
         Assert.Contains("Steel", Titles(F.lvBackgrounds))
@@ -237,6 +249,11 @@ Public Class MainWindowTests
         F.mnuOpenProjection.PerformClick()
         Dim P As frmPreview = Application.OpenForms.OfType(Of frmPreview).Last
         Assert.Equal("PROJECTION WINDOW", P.Text)
+        ' A middle-button drag over the background moves the window.
+        Dim Left As Integer = P.Left
+        GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(P.pnlback, {New MouseEventArgs(MouseButtons.Middle, 1, 10, 10, 0)})
+        GetType(Control).GetMethod("OnMouseMove", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(P.pnlback, {New MouseEventArgs(MouseButtons.Middle, 0, 30, 10, 0)})
+        Assert.Equal(Left + 20, P.Left)
         Dim KeyDown As Reflection.MethodInfo = GetType(frmPreview).GetMethod("ACTION_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         ' With nothing showing, Down shows the first song and scrolls it.
         KeyDown.Invoke(P, {P, New KeyEventArgs(Keys.Down)})
@@ -249,6 +266,9 @@ Public Class MainWindowTests
         P.DoResize()
         KeyDown.Invoke(P, {P, New KeyEventArgs(Keys.Escape)})
         Assert.True(P.IsDisposed)
+        ' The closed window no longer follows the song.
+        Dim Handlers As [Delegate] = CType(GetType(clsSong).GetField("ChangedEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(curSong), [Delegate])
+        Assert.DoesNotContain(P, Handlers.GetInvocationList.Select(Function(D) D.Target))
     End Sub
 
     <Fact>

@@ -62,6 +62,13 @@ Public Class SliderTests
         Handler.Invoke(S, {S, New MouseEventArgs(MouseButtons.Left, 0, 0, 200, 0)})
         Assert.Equal(80, S.SlideTop)
         Assert.Equal(Left, S.SlideLeft)
+        ' Dragged both ways from a grab point right of the handle's Left: it moves as far as the
+        ' mouse.
+        S.SlideDirection = ctlSlider.SlideDirectionType.Any
+        S.SlideLeft = 10
+        GetType(ctlSlider).GetMethod("pnlSlider_MouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(S, {S, New MouseEventArgs(MouseButtons.Left, 1, 15, 5, 0)})
+        Handler.Invoke(S, {S, New MouseEventArgs(MouseButtons.Left, 0, 20, 5, 0)})
+        Assert.Equal(15, S.SlideLeft)
     End Sub
 
     <Fact>
