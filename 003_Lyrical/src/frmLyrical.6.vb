@@ -271,7 +271,7 @@ Partial Public Class frmLyrical
         Gen.ShowDialog()
 
         ' Reloads the list so a background made in the generator appears.
-        LoadBackgroundIcons()
+        LoadBackgroundPanel()
     End Sub
     ' The delimiter of the RECORDING settings file, the same as the other settings files'.
     Private Const AppKey As String = Chr(18)

@@ -234,9 +234,13 @@ Public Class MainWindowTests
             Gen.btnSave.PerformClick()
             Assert.Single(Answer.Seen)
         End Using
+        Gen.Close()
+        ' Its settings without an image don't stop the list from loading after the generator.
+        Using Answer As New DialogAnswerer(DialogResult.Cancel)
+            F.mnuNew.PerformClick()
+        End Using
         IO.Directory.Delete(Blocked)
         IO.File.Delete(IO.Path.Combine("Backgrounds", "Blocked.INI"))
-        Gen.Close()
         F.LoadBackgroundIcons()
         Assert.Contains("Steel", Titles(F.lvBackgrounds))
         Assert.Equal(320, Image.FromFile(IO.Path.Combine("Backgrounds", "Steel.jpg")).Width)
