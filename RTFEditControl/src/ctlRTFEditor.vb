@@ -48,9 +48,7 @@ Public Class ctlRTFEditor
         End Get
         Set(ByVal Value As Boolean)
             rtf.WordWrap = Value
-            ' Index 21 is the word-wrap toggle in the toolbar's button order, so adding or moving
-            ' buttons shifts this index.
-            tbarRTF.Buttons(21).Pushed = Value
+            toolBarWordWrap.Pushed = Value
         End Set
     End Property
 
@@ -60,9 +58,6 @@ Public Class ctlRTFEditor
         Dim newfont As System.Drawing.Font
         Dim SelPos As Integer = rtf.SelectionStart
         Dim SelLen As Integer = rtf.SelectionLength
-        ' Formatting is done on the box itself: a copy assigned back through Rtf would lose fonts
-        ' and half-point sizes, which Mono's RTF reader does not keep.
-        Dim tTxt As RichTextBox = rtf
 
         ' Any failing step, such as a character whose font can't be read, is skipped and the rest
         ' carries on.
@@ -83,10 +78,10 @@ Public Class ctlRTFEditor
                 ' the whole selection at once would flatten mixed fonts. With an empty selection
                 ' the loop does nothing.
                 For i = SelPos To SelPos + SelLen - 1
-                    tTxt.SelectionStart = i
-                    tTxt.SelectionLength = 1
-                    newfont = tTxt.SelectionFont
-                    tTxt.SelectionFont = New System.Drawing.Font(newfont.Name, newfont.Size, NewStyle)
+                    rtf.SelectionStart = i
+                    rtf.SelectionLength = 1
+                    newfont = rtf.SelectionFont
+                    rtf.SelectionFont = New System.Drawing.Font(newfont.Name, newfont.Size, NewStyle)
                 Next
                 ' The loop moves the caret, so the old selection is restored after it.
                 rtf.SelectionStart = SelPos
@@ -94,20 +89,20 @@ Public Class ctlRTFEditor
 
             Case "FORMATITALIC"
                 For i = SelPos To SelPos + SelLen - 1
-                    tTxt.SelectionStart = i
-                    tTxt.SelectionLength = 1
-                    newfont = tTxt.SelectionFont
-                    tTxt.SelectionFont = New System.Drawing.Font(newfont.Name, newfont.Size, NewStyle)
+                    rtf.SelectionStart = i
+                    rtf.SelectionLength = 1
+                    newfont = rtf.SelectionFont
+                    rtf.SelectionFont = New System.Drawing.Font(newfont.Name, newfont.Size, NewStyle)
                 Next
                 rtf.SelectionStart = SelPos
                 rtf.SelectionLength = SelLen
 
             Case "FORMATUNDERLINE"
                 For i = SelPos To SelPos + SelLen - 1
-                    tTxt.SelectionStart = i
-                    tTxt.SelectionLength = 1
-                    newfont = tTxt.SelectionFont
-                    tTxt.SelectionFont = New System.Drawing.Font(newfont.Name, newfont.Size, NewStyle)
+                    rtf.SelectionStart = i
+                    rtf.SelectionLength = 1
+                    newfont = rtf.SelectionFont
+                    rtf.SelectionFont = New System.Drawing.Font(newfont.Name, newfont.Size, NewStyle)
                 Next
                 rtf.SelectionStart = SelPos
                 rtf.SelectionLength = SelLen
@@ -115,9 +110,9 @@ Public Class ctlRTFEditor
             Case "COLORDIALOG"
                 Dim Clr As System.Drawing.Color = GetColor(Color.Black)
                 For i = SelPos To SelPos + SelLen - 1
-                    tTxt.SelectionStart = i
-                    tTxt.SelectionLength = 1
-                    tTxt.SelectionColor = Clr
+                    rtf.SelectionStart = i
+                    rtf.SelectionLength = 1
+                    rtf.SelectionColor = Clr
                 Next
                 rtf.SelectionStart = SelPos
                 rtf.SelectionLength = SelLen
@@ -127,33 +122,33 @@ Public Class ctlRTFEditor
                 ' Default size 12 with precision 0, so the result is a whole point size.
                 NewSize = CInt(PopupSlider("Font Size", Slider.ctlSlider.SlideDirectionType.Vertical, 1, 101, 0, 1, 0, 12))
                 For i = SelPos To SelPos + SelLen - 1
-                    tTxt.SelectionStart = i
-                    tTxt.SelectionLength = 1
-                    newfont = tTxt.SelectionFont
-                    tTxt.SelectionFont = New System.Drawing.Font(newfont.Name, NewSize, newfont.Style)
+                    rtf.SelectionStart = i
+                    rtf.SelectionLength = 1
+                    newfont = rtf.SelectionFont
+                    rtf.SelectionFont = New System.Drawing.Font(newfont.Name, NewSize, newfont.Style)
                 Next
                 rtf.SelectionStart = SelPos
                 rtf.SelectionLength = SelLen
 
             Case "FONTINCREASE"
                 For i = SelPos To SelPos + SelLen - 1
-                    tTxt.SelectionStart = i
-                    tTxt.SelectionLength = 1
-                    newfont = tTxt.SelectionFont
+                    rtf.SelectionStart = i
+                    rtf.SelectionLength = 1
+                    newfont = rtf.SelectionFont
                     ' Grows by half a point per click, for example 12 to 12.5, and stops once the
                     ' size reaches 500.
-                    If newfont.Size < 500 Then tTxt.SelectionFont = New System.Drawing.Font(newfont.Name, newfont.Size + 0.5F, newfont.Style)
+                    If newfont.Size < 500 Then rtf.SelectionFont = New System.Drawing.Font(newfont.Name, newfont.Size + 0.5F, newfont.Style)
                 Next
                 rtf.SelectionStart = SelPos
                 rtf.SelectionLength = SelLen
 
             Case "FONTDECREASE"
                 For i = SelPos To SelPos + SelLen - 1
-                    tTxt.SelectionStart = i
-                    tTxt.SelectionLength = 1
-                    newfont = tTxt.SelectionFont
+                    rtf.SelectionStart = i
+                    rtf.SelectionLength = 1
+                    newfont = rtf.SelectionFont
                     ' Stops above 0.5 so the size never reaches zero, which a Font can't have.
-                    If newfont.Size > 0.5 Then tTxt.SelectionFont = New System.Drawing.Font(newfont.Name, newfont.Size - 0.5F, newfont.Style)
+                    If newfont.Size > 0.5 Then rtf.SelectionFont = New System.Drawing.Font(newfont.Name, newfont.Size - 0.5F, newfont.Style)
                 Next
                 rtf.SelectionStart = SelPos
                 rtf.SelectionLength = SelLen
@@ -196,9 +191,9 @@ Public Class ctlRTFEditor
     ''' </summary>
     Private Function NewFontStyle() As System.Drawing.FontStyle
         NewFontStyle = 0
-        If tbarRTF.Buttons(4).Pushed Then NewFontStyle = NewFontStyle Or Drawing.FontStyle.Bold
-        If tbarRTF.Buttons(5).Pushed Then NewFontStyle = NewFontStyle Or Drawing.FontStyle.Italic
-        If tbarRTF.Buttons(6).Pushed Then NewFontStyle = NewFontStyle Or Drawing.FontStyle.Underline
+        If toolBarBold.Pushed Then NewFontStyle = NewFontStyle Or Drawing.FontStyle.Bold
+        If toolBarItalic.Pushed Then NewFontStyle = NewFontStyle Or Drawing.FontStyle.Italic
+        If toolBarUnderline.Pushed Then NewFontStyle = NewFontStyle Or Drawing.FontStyle.Underline
     End Function
 
     ''' <summary>
@@ -236,18 +231,17 @@ Public Class ctlRTFEditor
         Dim SelFont As System.Drawing.Font = rtf.SelectionFont
         Dim JustAlign As HorizontalAlignment = rtf.SelectionAlignment
 
-        tbarRTF.Buttons(4).Pushed = ((SelFont.Style And Drawing.FontStyle.Bold) = Drawing.FontStyle.Bold)
-        tbarRTF.Buttons(5).Pushed = ((SelFont.Style And Drawing.FontStyle.Italic) = Drawing.FontStyle.Italic)
-        tbarRTF.Buttons(6).Pushed = ((SelFont.Style And Drawing.FontStyle.Underline) = Drawing.FontStyle.Underline)
+        toolBarBold.Pushed = ((SelFont.Style And Drawing.FontStyle.Bold) = Drawing.FontStyle.Bold)
+        toolBarItalic.Pushed = ((SelFont.Style And Drawing.FontStyle.Italic) = Drawing.FontStyle.Italic)
+        toolBarUnderline.Pushed = ((SelFont.Style And Drawing.FontStyle.Underline) = Drawing.FontStyle.Underline)
 
-        ' Indexes 13 to 15 are the three alignment toggles in toolbar order.
-        tbarRTF.Buttons(13).Pushed = (JustAlign = HorizontalAlignment.Left)
-        tbarRTF.Buttons(14).Pushed = (JustAlign = HorizontalAlignment.Center)
-        tbarRTF.Buttons(15).Pushed = (JustAlign = HorizontalAlignment.Right)
+        toolBarJustLeft.Pushed = (JustAlign = HorizontalAlignment.Left)
+        toolBarJustCenter.Pushed = (JustAlign = HorizontalAlignment.Center)
+        toolBarJustRight.Pushed = (JustAlign = HorizontalAlignment.Right)
 
     End Sub
 
-    Private Sub frmRTFEditor_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ctlRTFEditor_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         CreateFontMenu()
 
     End Sub
@@ -271,18 +265,17 @@ Public Class ctlRTFEditor
         Dim SelPos As Integer = rtf.SelectionStart
         Dim SelLen As Integer = rtf.SelectionLength
         Dim tMenu As MenuItem = CType(sender, MenuItem)
-        Dim tTxt As RichTextBox = rtf
         Dim i As Integer
 
         On Error Resume Next
 
         rtf.SuspendLayout()
         For i = SelPos To SelPos + SelLen - 1
-            tTxt.SelectionStart = i
-            tTxt.SelectionLength = 1
-            NewFont = tTxt.SelectionFont
+            rtf.SelectionStart = i
+            rtf.SelectionLength = 1
+            NewFont = rtf.SelectionFont
             ' Only the family changes; each character keeps its size and style.
-            tTxt.SelectionFont = New System.Drawing.Font(tMenu.Text, NewFont.Size, NewFont.Style)
+            rtf.SelectionFont = New System.Drawing.Font(tMenu.Text, NewFont.Size, NewFont.Style)
         Next
         rtf.SelectionStart = SelPos
         rtf.SelectionLength = SelLen

@@ -41,7 +41,7 @@ Public Class EditorTests
         Assert.Equal(20.5!, FontAt(8).Size)
         Assert.True(FontAt(8).Bold)
         Editor.RTFObject.Select(6, 5)
-        Editor.tbarRTF.Buttons(4).Pushed = False
+        Editor.toolBarBold.Pushed = False
         Click("FORMATITALIC", True)
         Click("FONTDECREASE")
         Assert.True(FontAt(8).Italic)
@@ -50,12 +50,12 @@ Public Class EditorTests
         Assert.True(FontAt(1).Bold)
         ' The buttons follow the selection.
         Editor.RTFObject.Select(1, 1)
-        Assert.True(Editor.tbarRTF.Buttons(4).Pushed)
-        Assert.False(Editor.tbarRTF.Buttons(5).Pushed)
+        Assert.True(Editor.toolBarBold.Pushed)
+        Assert.False(Editor.toolBarItalic.Pushed)
         Click("JUSTIFYCENTER")
         Assert.Equal(HorizontalAlignment.Center, Editor.RTFObject.SelectionAlignment)
         Editor.RTFObject.Select(2, 0)
-        Assert.True(Editor.tbarRTF.Buttons(14).Pushed)
+        Assert.True(Editor.toolBarJustCenter.Pushed)
         ' The font size from the popup slider: 14 for every character, each keeping its family.
         Editor.RTFObject.Select(0, 11)
         Using Answer As New DialogAnswerer(DialogResult.OK, Sub(D) SliderTo(14, D))
