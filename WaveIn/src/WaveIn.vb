@@ -224,7 +224,7 @@ Public Class WaveIn
 
 #End Region
 
-    ' WAVE FILE DELAR FIELDS
+    ' WAVE FILE FORMAT
     Private Const WAVE_FORMAT_PCM As Integer = &H1      '/* PCM format */
 
 #End Region
@@ -441,7 +441,7 @@ Public Class WaveIn
     Private m_pMMIOHandle As IntPtr
     Private m_waveFrmt As WAVEFORMATEX
     Private m_nBufferRecordingSize As Int32
-    Private m_waveHeaders(19) As WAVEHDR
+    Private m_waveHeaders(BUFFERS) As WAVEHDR
     ' Pinned while the device holds the headers' addresses, from their preparing to their release.
     Private m_hHeaders As GCHandle
 
@@ -462,7 +462,7 @@ Public Class WaveIn
 
     ''' <summary>
     ''' This is the highest buffer index, not the count: every loop runs 0 To BUFFERS, so 20 headers
-    ''' are used, and m_waveHeaders must be declared with this same upper bound.
+    ''' are used, and m_waveHeaders is declared with this upper bound.
     ''' </summary>
     Public Const BUFFERS As Integer = 19
 
@@ -588,7 +588,7 @@ Public Class WaveIn
 
         Dim I As Int32
         For I = 0 To BUFFERS
-            m_waveHeaders(I).dwFlags = False
+            m_waveHeaders(I).dwFlags = 0
         Next I
         Dim nResult As Integer
         ' Reset hands back every queued buffer before the stop. Only the stop result is kept in
@@ -617,8 +617,8 @@ Public Class WaveIn
 #Region "Marker Recording Handling"
     Public Sub AddMarker(ByVal sCue As String)
         Dim tmpMarker As CueInfo
-        ' Cue IDs are 1-based and follow the order in which markers are added. The label at 556
-        ' uses the same number so the two can be matched.
+        ' Cue IDs are 1-based and follow the order in which markers are added. The label written
+        ' in CloseFile uses the same number so the two can be matched.
         tmpMarker.CueData.ID = m_colMarkers.Count + 1
         ' The position is in sample frames: bytes recorded divided by block align. For example,
         ' 88200 bytes / 4 = 22050 frames, which is 0.5 s at 44100 Hz stereo 16-bit. The offset
@@ -710,10 +710,10 @@ Public Class WaveIn
             ' still queued again and recording continues.
             Try
                 Select Case m_waveFrmt.wBitsPerSample
-                    Case 8
+                    Case BitResolutionType.EightBit
                         Marshal.Copy(pPtr, WaveData8, 0, m_nBufferRecordingSize)
                         RaiseEvent AddWaveBuffer8(WaveData8)
-                    Case 16
+                    Case BitResolutionType.SixteenBit
                         ' The byte count is halved with integer division to give the number of
                         ' Int16 samples. For example, 8820 \ 2 = 4410.
                         Marshal.Copy(pPtr, WaveData16, 0, m_nBufferRecordingSize \ 2)
