@@ -2,7 +2,7 @@
 # Starts the program from its build folder (build it first with ./run-tests.sh), on a virtual
 # display where there is none, with the stand-ins of the song service and the update site.
 top=$(cd "$(dirname "$0")" && pwd)
-bin="$top/003_Lyrical/src/bin/Debug/net48"
+bin="$top/Lyrical/src/bin/Debug/net48"
 standins="$top/stubs/StandIns/bin/Debug/net48/StandIns.exe"
 mono "$standins" songs 8085 "$top/stubs/StandIns/catalogue.txt" & songs=$!
 mono "$standins" updates 8086 "$top/stubs/updates" "$top/stubs" & updates=$!
