@@ -1,4 +1,0 @@
-Partial Public Class frmLyrical
-	Inherits System.Windows.Forms.Form
-
-End Class
