@@ -102,7 +102,7 @@ Partial Public Class frmLyrical
         End If
 
     End Sub
-    Private Sub frmPreview_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnlPView.DoubleClick, rtfPreview.DoubleClick
+    Private Sub pnlPView_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnlPView.DoubleClick, rtfPreview.DoubleClick
 
     End Sub
 
@@ -238,7 +238,7 @@ Partial Public Class frmLyrical
     End Sub
 
 
-    Private Sub mnuDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuBGDelete.Click
+    Private Sub mnuBGDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuBGDelete.Click
         If lvBackgrounds.SelectedItems.Count = 0 Then Exit Sub
 
         Dim CurItem As ListViewItem

@@ -5,7 +5,7 @@ Imports System.Drawing.Drawing2D
 Partial Public Class frmLyrical
     Inherits System.Windows.Forms.Form
 
-    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmLyrical_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         LoadMain()
         LoadPlaylistPanel()
         LoadTimelinePanel()
@@ -186,7 +186,7 @@ Partial Public Class frmLyrical
     Public Sub RemoveDups()
     End Sub
 
-    Private Sub frmMain_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+    Private Sub frmLyrical_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Try
             MyCon.Close()
             MyCon.Dispose()
@@ -366,7 +366,7 @@ Partial Public Class frmLyrical
         frmReg.ShowDialog()
     End Sub
 
-    Private Sub mnuBGDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDelete.Click
+    Private Sub mnuDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDelete.Click
         If lvResults.SelectedItems.Count = 0 Then Exit Sub
         If XBOX("are you sure you want to delete the selected song from the database?", MsgBoxStyle.YesNo, "Delete A Song") = DialogResult.No Then Exit Sub
         Dim rs As New clsSQLRecordset(MyCon)
@@ -418,12 +418,12 @@ Partial Public Class frmLyrical
         frm.ShowDialog()
     End Sub
 
-    Private Sub OBJ_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUp.Click, _
+    Private Sub FocusMain_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUp.Click, _
 rtfText.Click, pnlPView.Click, pnlBack.Click, rtfPreview.Click, lvBackgrounds.Click, pnlTLine.Click, pnlStartSpacer.Click, pnlSBot.Click, pnlSBotRight.Click, pnlSTop.Click, pnlSTopRight.Click
         Lyrical.Focus()
     End Sub
 
-    Private Sub frmMain_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmLyrical_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If Me.ActiveControl.Name <> "rtfEditor" Then
             If e.KeyCode = Keys.PageDown Or e.KeyCode = Keys.Down Or e.KeyCode = Keys.Next Then ScrollDown()
             If e.KeyCode = Keys.PageUp Or e.KeyCode = Keys.Up Or e.KeyCode = Keys.Prior Then ScrollUp()

@@ -521,7 +521,7 @@ Partial Public Class frmLyrical
         End With
 
     End Sub
-    Private Sub sldA_SlideEvent(ByVal oltdX As Integer, ByVal oltdY As Integer, ByVal newX As Integer, ByVal newY As Integer) Handles sldA.SlideEvent
+    Private Sub sldA_SlideEvent(ByVal oldX As Integer, ByVal oldY As Integer, ByVal newX As Integer, ByVal newY As Integer) Handles sldA.SlideEvent
         SetPosition()
     End Sub
     Public Sub SetPosition()
