@@ -846,11 +846,11 @@ Exit_Sub:
             Try
                 Select Case m_waveFrmt.wBitsPerSample
 
-                    Case 8
+                    Case BitResolutionType.EightBit
                         Marshal.Copy(ptr, WaveData8, 0, m_nBufferRecordingSize)
                         RaiseEvent AddWaveBuffer8(WaveData8)
 
-                    Case 16
+                    Case BitResolutionType.SixteenBit
                         Marshal.Copy(ptr, WaveData16, 0, m_nBufferRecordingSize \ 2)
                         RaiseEvent AddWaveBuffer16(WaveData16)
 

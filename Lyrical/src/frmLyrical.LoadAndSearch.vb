@@ -46,7 +46,7 @@ Partial Public Class frmLyrical
                     Me.TopMost = False
                     Dim intfN As Integer = FreeFile()
                     FileOpen(intfN, "VERSION.txt", OpenMode.Output)
-                    Print(intfN, "2006.08.01A")
+                    Print(intfN, MyVersion)
                     FileClose(intfN)
                     IsADMIN = True
                 End If
@@ -66,7 +66,7 @@ Partial Public Class frmLyrical
 
         CheckReg()
 
-        Me.Text = "LYRICAL    ver: 2006.08.01A"
+        Me.Text = "LYRICAL    ver: " + MyVersion
 
         If Not IsADMIN Then
             A.Show("Checking For Updates")

@@ -379,7 +379,7 @@ Nxt:
     End Function
 
     Public Function UnJunkText(ByVal S As String) As String
-        Dim A() As String = S.Split(CChar(Chr(17)))
+        Dim A() As String = S.Split(Chr(17))
         Dim X As Integer
         Dim RV As String
         If A.Length = 0 OrElse S = "" Then Return ""
@@ -418,32 +418,32 @@ Nxt:
         O.Close()
         FileClose()
         Lyrical.Cursor = Cursors.Default
-        Lyrical.Text = "LYRICAL    ver: 2006.08.01A"
+        Lyrical.Text = "LYRICAL    ver: " + MyVersion
         XBOX("Export Complete", MsgBoxStyle.OkOnly, "", "YES", "NO", "OK", "CANCEL")
     End Sub
 
     Public Sub ImportData(ByVal FName As String)
         Dim X, LL As Integer
         Dim S As String = GetFileAsString(FName)
-        Dim A() As String = S.Split(CChar(Chr(19)))
+        Dim A() As String = S.Split(Chr(19))
         LL = A.Length
         Dim O As New clsSQLRecordset(MyCon)
         Dim T() As String
         For X = 1 To LL - 1
             Lyrical.Text = "Importing: " + CStr(X) + "/" + CStr(LL)
             Application.DoEvents()
-            T = A(X).Split(CChar(Chr(18)))
+            T = A(X).Split(Chr(18))
             O.Open("Select * From Songs Where ID = -1")
             O.AddNew()
-            O("Title", True) = UnJunkText(CStr(T(0)))
-            O("Artist", True) = UnJunkText(CStr(T(1)))
-            O("Album", True) = UnJunkText(CStr(T(2)))
-            O("Lyrics", True) = UnJunkText(CStr(T(3)))
-            O("Notes", True) = UnJunkText(CStr(T(4)))
+            O("Title", True) = UnJunkText(T(0))
+            O("Artist", True) = UnJunkText(T(1))
+            O("Album", True) = UnJunkText(T(2))
+            O("Lyrics", True) = UnJunkText(T(3))
+            O("Notes", True) = UnJunkText(T(4))
             O.Update()
             O.Close()
         Next
-        Lyrical.Text = "LYRICAL    ver: 2006.08.01A"
+        Lyrical.Text = "LYRICAL    ver: " + MyVersion
         XBOX("Import Complete", MsgBoxStyle.OkOnly, "", "YES", "NO", "OK", "CANCEL")
     End Sub
 
@@ -530,7 +530,7 @@ Nxt:
         FRM.rtfPreview.Width = CInt(CSng(CT("WIDTH", "")) * FRM.pnlback.Width)
         FRM.rtfPreview.SendToBack()
         FRM.CalcPreviewSize()
-        CType(FRM, Control).Refresh()
+        FRM.Refresh()
     End Sub
 
     Public Sub LoadBackground(ByVal FRM As frmLyrical)
@@ -584,7 +584,7 @@ Nxt:
         FRM.rtfPreview.Width = CInt(CSng(CT("WIDTH", "")) * FRM.pnlback.Width)
         FRM.rtfPreview.SendToBack()
         FRM.CalcPreviewSize()
-        CType(FRM, Control).Refresh()
+        FRM.Refresh()
     End Sub
 
     Public Sub GetNCFPPT()
@@ -615,7 +615,7 @@ Nxt:
     End Enum
 
     Public Function GetRTFColorTable(ByVal RTF As String) As String
-        Dim RS As Integer = RTF.ToLower.IndexOf(("{\colortbl"))
+        Dim RS As Integer = RTF.ToLower.IndexOf("{\colortbl")
         If RS = -1 Then Return ""
         Dim RE As Integer = RTF.IndexOf("}", RS)
         Return RTF.Substring(RS, RE - RS + 1)
@@ -623,7 +623,7 @@ Nxt:
     End Function
 
     Public Function SetRTFColorTable(ByVal RTF As String, ByVal ColorTable As String) As String
-        Dim RS As Integer = RTF.ToLower.IndexOf(("{\colortbl"))
+        Dim RS As Integer = RTF.ToLower.IndexOf("{\colortbl")
         If RS = -1 Then Return RTF
         Dim RE As Integer = RTF.IndexOf("}", RS)
         SetRTFColorTable = (RTF.Substring(0, RS) + ColorTable + RTF.Substring(RE + 1))
