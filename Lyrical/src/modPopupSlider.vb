@@ -4,7 +4,7 @@
 Module modPopupSlider
 
     Function PopupSlider(ByVal Title As String, _
-        Optional ByVal SlideDirection As Slider.ctlSlider.SlideDirectionType = 0, _
+        Optional ByVal SlideDirection As Slider.ctlSlider.SlideDirectionType = Slider.ctlSlider.SlideDirectionType.Horizontal, _
         Optional ByVal SlideHScale As Single = 1.0, _
         Optional ByVal SlideVScale As Single = 1.0, _
         Optional ByVal SlideHOffset As Single = 0.0, _
@@ -31,17 +31,17 @@ Module modPopupSlider
         sld.ShowValue = True
 
         Dlg.Controls.Add(sld)
-        ' 2 is the two-way slider and gets no default value. A direction other than 0 to 2 keeps
-        ' the default size and returns 0.
+        ' The two-way slider gets no default value. A direction outside the three keeps the
+        ' default size and returns 0.
         Select Case SlideDirection
-            Case 2
+            Case Slider.ctlSlider.SlideDirectionType.Any
                 Dlg.Width = 200
                 Dlg.Height = 200
-            Case 0
+            Case Slider.ctlSlider.SlideDirectionType.Horizontal
                 Dlg.Width = 200
                 Dlg.Height = 50
                 sld.SlideHValue(True) = DefaultValue
-            Case 1
+            Case Slider.ctlSlider.SlideDirectionType.Vertical
                 Dlg.Width = 50
                 Dlg.Height = 200
                 sld.SlideVValue(True) = DefaultValue
@@ -61,12 +61,12 @@ Module modPopupSlider
         Dlg.ShowDialog()
 
         Select Case SlideDirection
-            Case 2
+            Case Slider.ctlSlider.SlideDirectionType.Any
                 ' The two-way value is the product. For example, 0.5 × 0.8 gives 0.4.
                 Result = sld.SlideHValue(True) * sld.SlideVValue(True)
-            Case 0
+            Case Slider.ctlSlider.SlideDirectionType.Horizontal
                 Result = sld.SlideHValue(True)
-            Case 1
+            Case Slider.ctlSlider.SlideDirectionType.Vertical
                 Result = sld.SlideVValue(True)
         End Select
 
