@@ -523,10 +523,10 @@ Public Class WaveIn
         Dim nTotalDevs As Int32
         Dim nIndex As Int32
         Dim nIndex2 As Int32
-        Dim Cllctn As Collection
+        Dim tmpColl As Collection
 
         Dim cps As WAVEOUTCAPS
-        Dim dvceName As String
+        Dim sDeviceName As String
 
         nTotalDevs = waveOutGetNumDevs()
 
@@ -534,24 +534,24 @@ Public Class WaveIn
             Return Nothing
         End If
 
-        Cllctn = New Collection
+        tmpColl = New Collection
 
         For nIndex = 0 To nTotalDevs - 1
 
             waveOutGetDevCaps(nIndex, cps, Marshal.SizeOf(cps))
-            dvceName = cps.szPname
-            Cllctn.Add(dvceName)
+            sDeviceName = cps.szPname
+            tmpColl.Add(sDeviceName)
 
         Next
 
-        Dim devName(Cllctn.Count - 1) As String
+        Dim tmpSNames(tmpColl.Count - 1) As String
 
         ' Collection is 1-based, hence nIndex2 - 1 for the 0-based array.
-        For nIndex2 = 1 To Cllctn.Count
-            devName(nIndex2 - 1) = CType(Cllctn(nIndex2), String)
+        For nIndex2 = 1 To tmpColl.Count
+            tmpSNames(nIndex2 - 1) = CType(tmpColl(nIndex2), String)
         Next
 
-        Return devName
+        Return tmpSNames
 
     End Function
 
@@ -563,10 +563,10 @@ Public Class WaveIn
         Dim nTotalDevs As Int32
         Dim nIndex As Int32
         Dim nIndex2 As Int32
-        Dim Cllctn As Collection
+        Dim tmpColl As Collection
 
         Dim cps As WAVEINCAPS
-        Dim dvceName As String
+        Dim sDeviceName As String
 
         nTotalDevs = waveInGetNumDevs()
 
@@ -574,23 +574,23 @@ Public Class WaveIn
             Return Nothing
         End If
 
-        Cllctn = New Collection
+        tmpColl = New Collection
 
         For nIndex = 0 To nTotalDevs - 1
 
             waveInGetDevCaps(nIndex, cps, Marshal.SizeOf(cps))
-            dvceName = cps.szPname
-            Cllctn.Add(dvceName)
+            sDeviceName = cps.szPname
+            tmpColl.Add(sDeviceName)
 
         Next
 
-        Dim devName(Cllctn.Count - 1) As String
+        Dim tmpSNames(tmpColl.Count - 1) As String
 
-        For nIndex2 = 1 To Cllctn.Count
-            devName(nIndex2 - 1) = CType(Cllctn(nIndex2), String)
+        For nIndex2 = 1 To tmpColl.Count
+            tmpSNames(nIndex2 - 1) = CType(tmpColl(nIndex2), String)
         Next
 
-        Return devName
+        Return tmpSNames
 
     End Function
 
