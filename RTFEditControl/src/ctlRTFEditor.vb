@@ -186,7 +186,7 @@ Public Class ctlRTFEditor
     End Sub
 
     ''' <summary>
-    ''' Bold, italic and underline are read from toolbar indexes 4, 5 and 6 together, so one click
+    ''' Bold, italic and underline are read from their three toolbar buttons together, so one click
     ''' rewrites all three attributes of the selection.
     ''' </summary>
     Private Function NewFontStyle() As System.Drawing.FontStyle
